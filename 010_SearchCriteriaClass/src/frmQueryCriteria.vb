@@ -729,7 +729,7 @@ Partial Public Class frmQueryCriteria
                     If Not strQueryValue.Equals(String.Empty) Then
                         ' Based on column type to justify the value
                         Select Case enuColDataTypeTmp
-                            Case enumColumnDataType.cusINTEGER
+                            Case enumColumnDataType.IntgerType
                                 ' parse integer
                                 Try
                                     ' Integer.Parse follows the current culture and allows no
@@ -743,7 +743,7 @@ Partial Public Class frmQueryCriteria
                                     objErrNumber = ex
                                     blnError = True
                                 End Try
-                            Case enumColumnDataType.cusNUMERIC
+                            Case enumColumnDataType.NumericType
                                 Try
                                     ' IsNumeric accepts decimals and, under the current
                                     ' culture, group separators, so "1,000.5" passes where the
@@ -755,7 +755,7 @@ Partial Public Class frmQueryCriteria
                                     objErrText = ex
                                     blnError = True
                                 End Try
-                            Case enumColumnDataType.cusDATE
+                            Case enumColumnDataType.DateTimeType
                                 ' parse date
                                 Try
                                     ' Date.Parse follows the current culture, so the same text
@@ -805,14 +805,14 @@ Partial Public Class frmQueryCriteria
                 If Not CStr(Me.dgCriteria.Item(intCheckRow, 1)).Trim.Equals(String.Empty) Then
                     ' Based on column type to justify the value
                     Select Case GetDBFieldInteger(m_dtTB.Rows(intCheckRow).Item(m_cstrDataTypeCol))
-                        Case enumColumnDataType.cusINTEGER
+                        Case enumColumnDataType.IntgerType
                             ' parse integer
                             Try
                                 intValue = Integer.Parse(CStr(Me.dgCriteria.Item(intCheckRow, 2)))
                             Catch ex As FormatException
                                 blnError = True
                             End Try
-                        Case enumColumnDataType.cusNUMERIC
+                        Case enumColumnDataType.NumericType
                             Try
                                 If Not IsNumeric(CStr(Me.dgCriteria.Item(intCheckRow, 2))) Then
                                     blnError = True
@@ -820,7 +820,7 @@ Partial Public Class frmQueryCriteria
                             Catch ex As Exception
                                 blnError = True
                             End Try
-                        Case enumColumnDataType.cusDATE
+                        Case enumColumnDataType.DateTimeType
                             ' parse date
                             Try
                                 datValue = Date.Parse(CStr(Me.dgCriteria.Item(intCheckRow, 2)))
