@@ -59,6 +59,10 @@
        ByVal bounds As System.Drawing.Rectangle, ByVal [readOnly] As Boolean, ByVal instantText As String, ByVal cellIsVisible As Boolean)
 
         Try
+            ' A row picked from outside the grid, by typing in the search box, is not edited:
+            ' the base Edit would take the focus, and with it the typing.
+            If Not Me.DataGridTableStyle.DataGrid.ContainsFocus Then Exit Sub
+
             ' The base Edit places the column's TextBox, whose bounds, text and style are copied
             ' below.
             If cellIsVisible = True Then

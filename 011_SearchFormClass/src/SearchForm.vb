@@ -259,6 +259,7 @@ Partial Public Class SearchForm : Inherits MarshalByRefObject : Implements IDisp
             m_frmSearch.dgSearch.TableStyles.Clear()
             m_frmSearch.dgSearch.TableStyles.Add(m_TableStyle)
             m_frmSearch.SearchColumnGridStylesCollection = m_SearchColumnStyleCollection
+            m_frmSearch.AutoAjustColumnWidth = m_blnAutoAdjustColumnWidth
 
             intResult = m_frmSearch.ShowDialog(m_ParentForm)
 

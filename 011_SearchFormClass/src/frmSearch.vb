@@ -530,7 +530,7 @@ Imports GetDBFieldValue.GetDBFieldValue
                 For intLoop = 0 To intSearchColGridStyleCount - 1
                     If intLoop <= intDGCount Then
                         objColGridStyle = SearchColumnGridStyleCollection(intLoop)
-                        If objColGridStyle.ColumnAdjustment = UserDefinedStruct.enumColumnAdjustment.ColAdjAutoSize Then
+                        If objColGridStyle.ColumnAdjustment = UserDefinedStruct.enumColumnAdjustment.AutoColumnAdjustment Then
                             AutoSizeCol(intLoop)
                         End If
                     End If
@@ -627,7 +627,7 @@ Imports GetDBFieldValue.GetDBFieldValue
 
     End Sub
 
-    Private Sub txtSearch_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSearch.KeyPress
+    Private Sub txtSearch_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSearch.TextChanged
         Try
 
             If txtSearch.Focused Then

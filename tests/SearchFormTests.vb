@@ -1,0 +1,79 @@
+Imports SearchFormClass
+Imports UserDefinedStruct
+
+Public Class SearchFormTests
+
+    Private Shared Function NewSearchForm() As SearchForm
+        Dim dt As New DataTable("Customers")
+        dt.Columns.Add("Code", GetType(String))
+        dt.Columns.Add("Name", GetType(String))
+        dt.Rows.Add("A01", "Alice")
+        dt.Rows.Add("B02", "Bob")
+        dt.Rows.Add("B03", "Brian")
+        Dim styles As New SearchGridColumnStyleCollection
+        styles.Add(New SearchGridColumnStyle("Code", "Customer code", HorizontalAlignment.Left, enumColumnAdjustment.UserDefinedColumnAdjustment, 70))
+        styles.Add(New SearchGridColumnStyle("1", "Customer name", HorizontalAlignment.Left, enumColumnAdjustment.UserDefinedColumnAdjustment, 150))
+        Dim sf As New SearchForm
+        sf.ShowMSG = False
+        sf.ShowSearchFormWithEffect = False
+        sf.SearchTable = dt
+        sf.AddTableStyleColumn(styles)
+        Return sf
+    End Function
+
+    Private Shared Function Find(Of T As Control)(ByVal frm As Form, ByVal strName As String) As T
+        Return CType(frm.Controls.Find(strName, True)(0), T)
+    End Function
+
+    Private Shared Function ShowWith(ByVal sf As SearchForm, ByVal act As Action(Of Form)) As Integer
+        Dim t As New Timer With {.Interval = 300}
+        AddHandler t.Tick, Sub()
+                               t.Stop()
+                               act(sf.SearchFormObject)
+                           End Sub
+        t.Start()
+        Dim intRow As Integer = sf.ShowSearchForm()
+        t.Dispose()
+        Return intRow
+    End Function
+
+    <Fact>
+    Public Sub TypedTextPicksTheFirstMatchingRow()
+        Dim sf As SearchForm = NewSearchForm()
+        Dim cols As GridColumnStylesCollection = Nothing
+        Dim log As String = ""
+        Dim intRow As Integer = ShowWith(sf, Sub(frm)
+                                                 cols = Find(Of DataGrid)(frm, "dgSearch").TableStyles(0).GridColumnStyles
+                                                 Dim txt As TextBox = Find(Of TextBox)(frm, "txtSearch")
+                                                 txt.Focus()
+                                                 TypeText(txt, "br")
+                                                 log = txt.Text
+                                                 Find(Of Button)(frm, "btnOK").PerformClick()
+                                             End Sub)
+        Assert.Equal(2, cols.Count)
+        Assert.Equal("Customer name", cols(1).HeaderText)
+        Assert.Equal("Name", cols(1).MappingName)
+        Assert.Equal(150, cols(1).Width)
+        Assert.Equal("br", log)
+        Assert.Equal(2, intRow)
+    End Sub
+
+    <Fact>
+    Public Sub EnterOnACellReturnsItsRow()
+        Dim sf As SearchForm = NewSearchForm()
+        Dim intRow As Integer = ShowWith(sf, Sub(frm)
+                                                 Dim grid As DataGrid = Find(Of DataGrid)(frm, "dgSearch")
+                                                 grid.Focus()
+                                                 grid.CurrentCell = New DataGridCell(1, 1)
+                                                 PressKey(frm.ActiveControl, Keys.Enter)
+                                             End Sub)
+        Assert.Equal(1, intRow)
+    End Sub
+
+    <Fact>
+    Public Sub CancelReturnsMinusOne()
+        Dim sf As SearchForm = NewSearchForm()
+        Assert.Equal(-1, ShowWith(sf, Sub(frm) Find(Of Button)(frm, "btnCancel").PerformClick()))
+    End Sub
+
+End Class
