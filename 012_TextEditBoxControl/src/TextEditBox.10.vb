@@ -573,7 +573,7 @@ Partial Public Class TextEditBox
                     txtEdit.Text = _
                             .FillStringPattern(txtEdit.Text, _
                                         m_strOutputFormatPattern, _
-                                        FillStringDirection.FillLeft2Right)
+                                        FillStringDirection.FromLeft)
                 End With
 
             End If
@@ -1175,7 +1175,7 @@ Partial Public Class TextEditBox
             Handles txtEdit.AutoSizeChanged
 
         Try
-            RaiseEvent TextEditBoxTextAcceptsTabChanged(sender, e)
+            RaiseEvent TextEditBoxTextAutoSizeChanged(sender, e)
         Catch ex As Exception
             ClassErrorHandle(ex, _
                     "txtEdit_AutoSizeChanged")

@@ -54,6 +54,64 @@ Partial Public Class TextEditBox
     Public Delegate Sub LabelDescriptionMouseUpEventHandler(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
     Public Delegate Sub LabelDescriptionMouseWheelEventHandler(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
     Public Delegate Sub LabelDescriptionRightToLeftChangedEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub LabelDescriptionSystemColorsChangedEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub LabelDescriptionTextAlignChangedEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub LabelDescriptionTextChangedEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+
+#End Region
+
+#Region "TextBox Custom Event"
+
+    Public Delegate Sub TexTEditBoxTextDragDropEventHandler(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Public Delegate Sub TextEditBoxTextAcceptsTabChangedEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TextEditBoxTextAutoSizeChangedEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TextEditBoxTextBackColorChangedEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TextEditBoxTextBindingContextChangedEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TextEditBoxTextBorderStyleChangedEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TextEditBoxTextCausesValidationChangedEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TextEditBoxTextChangeUICuesEventHandler(ByVal sender As Object, ByVal e As System.Windows.Forms.UICuesEventArgs)
+    Public Delegate Sub TextEditBoxTextClickEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TextEditBoxTextContextMenuChangedEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TextEditBoxTextDisposedEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TextEditBoxTextDockChangedEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TextEditBoxTextDoubleClickEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TextEditBoxTextDragEnterEventHandler(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Public Delegate Sub TextEditBoxTextDragLeaveEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TextEditBoxTextDragOverEventHandler(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Public Delegate Sub TextEditBoxTextFontChangedEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TextEditBoxTextForeColorChangedEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TextEditBoxTextGotFocusEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TextEditBoxTextHideSelectionChangedEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TextEditBoxTextKeyDownEventHandler(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Public Delegate Sub TextEditBoxTextKeyPressEventHandler(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Public Delegate Sub TextEditBoxTextKeyUpEventHandler(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Public Delegate Sub TextEditBoxTextLayoutEventHandler(ByVal sender As Object, ByVal e As System.Windows.Forms.LayoutEventArgs)
+    Public Delegate Sub TextEditBoxTextLeaveEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TextEditBoxTextLostFocusEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TextEditBoxTextModifiedChangedEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TextEditBoxTextMouseDownEventHandler(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Public Delegate Sub TextEditBoxTextMouseEnterEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TextEditBoxTextMouseHoverEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TextEditBoxTextMouseLeaveEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TextEditBoxTextMouseMoveEventHandler(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Public Delegate Sub TextEditBoxTextMouseUpEventHandler(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Public Delegate Sub TextEditBoxTextMouseWheelEventHandler(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Public Delegate Sub TextEditBoxTextMultilineChangedEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TextEditBoxTextReadOnlyChangedEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TextEditBoxTextRightToLeftChangedEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TextEditBoxTextSystemColorsChangedEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TextEditBoxTextTextAlignChangedEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TextEditBoxTextTextChangedEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+
+#End Region
+
+#Region "TextEditBox Event"
+
+    Public Delegate Sub OnSearchCriteriaActiviatedEventHandler(ByVal sender As Object, ByVal e As TextEditBoxEventArgs)
+    Public Delegate Sub OnTextEditBoxValidatingErrorEventHandler(ByVal sender As Object, ByVal e As TextEditBoxErrorEventArgs)
+    Public Delegate Sub TextEditBoxValidatingEventHandler(ByVal sender As Object, ByVal e As TextEditBoxCancelEventArgs)
+    Public Delegate Sub TextEditBoxValidatedEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TextEditBoxButtonClickedEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
 
 #End Region
 

@@ -10,7 +10,6 @@ Imports System.CodeDom.Compiler
 Imports Microsoft.VisualBasic
 
 Imports System.Drawing.Design
-Imports System.ComponentModel.Design.IDesigner
 Imports System.Windows.Forms.Design
 
 Imports System.Drawing
@@ -62,7 +61,7 @@ Partial Public Class TextEditBox
         ' count as success. Only a search that runs and finds no match returns False.
         InstantSearchRecord = True
         Try
-            If Not (m_DSType = enumDataSourceType.None) Then
+            If Not (m_DSType = enumDataSourceType.NoneSelected) Then
                 If (Not m_DataSource Is Nothing) Then
                     Select Case m_DSType
                         Case enumDataSourceType.DataSet
@@ -86,7 +85,7 @@ Partial Public Class TextEditBox
         Dim dt As DataTable = Nothing
 
         Try
-            If Not (m_DSType = enumDataSourceType.None) Then
+            If Not (m_DSType = enumDataSourceType.NoneSelected) Then
                 If (Not m_DataSource Is Nothing) Then
                     Select Case m_DSType
                         Case enumDataSourceType.DataSet

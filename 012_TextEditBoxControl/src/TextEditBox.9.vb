@@ -359,7 +359,7 @@ Partial Public Class TextEditBox
                             .txtEdit.Text = _
                                     oStrPattern.UnFillStringPattern( _
                                         .txtEdit.Text, m_strOutputFormatPattern, _
-                                        FillStringDirection.FillStringDefault)
+                                        FillStringDirection.FromLeft)
                         End If
 
                 End Select
