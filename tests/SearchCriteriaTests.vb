@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports SearchCriteriaClass
 Imports UserDefinedStruct
 
@@ -11,40 +12,98 @@ Public Class SearchCriteriaTests
         Return CType(frm.Controls.Find(strName, True)(0), T)
     End Function
 
-    <Fact>
-    Public Sub OkHandsBackOperatorsAndValues()
-        Dim col As New SearchColumnQueryCollection
+    ' Shows the dialog over a string, an integer (default 5) and a locked query, runs one step
+    ' a timer tick while it is open, and gives back whether OK was taken.
+    Private Shared Function ShowWithSteps(ByVal col As SearchColumnQueryCollection, ByVal ParamArray steps() As Action(Of frmQueryCriteria)) As Boolean
+        Dim sc As New SearchCriteria
+        Dim intStep As Integer = 0
+        Dim blnResult As Boolean
+        Dim t As New Timer With {.Interval = 200}
         col.Add(NewQuery("Name", enumColumnDataType.StringType, "", True))
         col.Add(NewQuery("Qty", enumColumnDataType.IntgerType, "5", True))
         col.Add(NewQuery("Code", enumColumnDataType.StringType, "X", False))
-        Dim sc As New SearchCriteria
         sc.ShowMSG = False
         sc.LanguageCode = "en-us"
         sc.SearchQueryCriteriaCollection = col
-        Dim frm As frmQueryCriteria = sc.SearchCriteriaFormObject
-        Dim log As String = ""
-        Dim t As New Timer With {.Interval = 300}
         AddHandler t.Tick, Sub()
-                               t.Stop()
-                               Try
-                                   Find(Of DataGrid)(frm, "dgCriteria").CurrentCell = New DataGridCell(0, 1)
-                                   Dim cbo As NoKeyUpCombo = Find(Of DataGrid)(frm, "dgCriteria").Controls.OfType(Of NoKeyUpCombo)().First()
-                                   cbo.SelectedItem = "LIKE"
-                                   Find(Of DataGrid)(frm, "dgCriteria")(0, 2) = "Ab%"
-                               Catch ex As Exception
-                                   log &= ex.ToString
-                               End Try
-                               Find(Of Button)(frm, "btnOK").PerformClick()
+                               If intStep < steps.Length Then steps(intStep)(sc.SearchCriteriaFormObject)
+                               intStep += 1
                            End Sub
         t.Start()
-        Dim blnResult As Boolean
-        Dim result As SearchColumnQueryCollection = col
-        sc.ShowSearchForm(blnResult, result)
-        Assert.Equal("", log & If(sc.LastException Is Nothing, "", sc.LastException.ToString))
+        sc.ShowSearchForm(blnResult, col)
+        t.Dispose()
+        Assert.Equal(steps.Length, intStep)
+        Return blnResult
+    End Function
+
+    <Fact>
+    Public Sub OkHandsBackOperatorsAndValues()
+        Dim col As New SearchColumnQueryCollection
+        Dim blnLockedEditable As Boolean = True
+        Dim blnResult As Boolean = ShowWithSteps(col, Sub(frm)
+                                                          Dim grid As DataGrid = Find(Of DataGrid)(frm, "dgCriteria")
+                                                          grid.CurrentCell = New DataGridCell(2, 1)
+                                                          blnLockedEditable = grid.Controls.OfType(Of NoKeyUpCombo)().Any(Function(c) c.Visible)
+                                                          grid.CurrentCell = New DataGridCell(0, 1)
+                                                          grid.Controls.OfType(Of NoKeyUpCombo)().Single(Function(c) c.Visible).SelectedItem = "LIKE"
+                                                          grid(0, 2) = "Ab%"
+                                                          Find(Of Button)(frm, "btnOK").PerformClick()
+                                                      End Sub)
+        Assert.False(blnLockedEditable)
         Assert.True(blnResult)
-        Assert.Equal("LIKE", result.Item(0).QueryOperator)
-        Assert.Equal("Ab%", result.Item(0).QueryValue)
-        Assert.Equal("5", result.Item(1).QueryValue)
+        Assert.Equal("LIKE Ab%", col(0).QueryOperator & " " & col(0).QueryValue)
+        Assert.Equal("= 5", col(1).QueryOperator & " " & col(1).QueryValue)
+    End Sub
+
+    <Fact>
+    Public Sub NonIntegerValueKeepsDialogOpenAndCancelLeavesCollection()
+        Dim col As New SearchColumnQueryCollection
+        Dim strError As String = Nothing
+        Dim blnResult As Boolean = ShowWithSteps(col, Sub(frm)
+                                                          Dim grid As DataGrid = Find(Of DataGrid)(frm, "dgCriteria")
+                                                          grid.CurrentCell = New DataGridCell(1, 2)
+                                                          grid(1, 2) = "12x"
+                                                          Find(Of Button)(frm, "btnOK").PerformClick()
+                                                      End Sub,
+                                                      Sub(frm)
+                                                          Dim err As ErrorProvider = CType(GetType(frmQueryCriteria).GetProperty("errProvider", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm), ErrorProvider)
+                                                          If frm.Visible Then strError = err.GetError(Find(Of DataGrid)(frm, "dgCriteria"))
+                                                          Find(Of Button)(frm, "btnCancel").PerformClick()
+                                                      End Sub)
+        Assert.Equal("This value does not suit the field's type.", strError)
+        Assert.False(blnResult)
+        Assert.Equal("", col(1).QueryValue)
+    End Sub
+
+    <Fact>
+    Public Sub CaptionXMLSetsTextsToolTipsAndFontSize()
+        Dim strFile As String = Path.GetTempFileName()
+        Dim rows() As String = {"frmDemo|FORM_FONTSIZE|12|", "frmDemo|frmDemo|Demo form|", "frmDemo|gboBox|Box|", "frmDemo|btnA|Button A|Press A",
+                                "frmDemo|lblB|Label B|", "frmDemo|tabMain.pgOne|Page one|First page", "frmDemo|sbMain.StatusBarPanel(0)|Ready|State"}
+        File.WriteAllText(strFile, "<LangCapDS>" & String.Concat(rows.Select(Function(r) String.Format("<langcaption><LangCode>en-us</LangCode><ContainerName>{0}</ContainerName><IdentityName>{1}</IdentityName><TextMSG>{2}</TextMSG><ToolTip>{3}</ToolTip></langcaption>", r.Split("|"c)))) & "</LangCapDS>")
+        Dim frm As New Form With {.Name = "frmDemo"}
+        Dim gbo As New GroupBox With {.Name = "gboBox"}, btnA As New Button With {.Name = "btnA"}
+        Dim pnl As New Panel With {.Name = "pnlB"}, lblB As New Label With {.Name = "lblB"}
+        Dim tabMain As New TabControl With {.Name = "tabMain"}, pgOne As New TabPage With {.Name = "pgOne"}
+        Dim sbMain As New StatusBar With {.Name = "sbMain"}, sbp As New StatusBarPanel
+        Dim ttp As New ToolTip
+        gbo.Controls.Add(btnA)
+        pnl.Controls.Add(lblB)
+        tabMain.TabPages.Add(pgOne)
+        sbMain.Panels.Add(sbp)
+        frm.Controls.AddRange(New Control() {gbo, pnl, tabMain, sbMain})
+        Try
+            Dim objLangCap As New LangCapXML(strFile, "en-us")
+            objLangCap.FormObject = frm
+            objLangCap.ToolTipControl = ttp
+            objLangCap.LoadControlResourceText()
+            Assert.Null(objLangCap.ErrorException)
+        Finally
+            File.Delete(strFile)
+        End Try
+        Assert.Equal(12.0F, frm.Font.Size)
+        Assert.Equal("Demo form|Box|Button A|Label B|Page one|Ready", String.Join("|", frm.Text, gbo.Text, btnA.Text, lblB.Text, pgOne.Text, sbp.Text))
+        Assert.Equal("Press A|First page|State", String.Join("|", ttp.GetToolTip(btnA), ttp.GetToolTip(pgOne), sbp.ToolTipText))
     End Sub
 
 End Class
