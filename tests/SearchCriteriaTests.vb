@@ -13,7 +13,7 @@ Public Class SearchCriteriaTests
     End Function
 
     ' Shows the dialog over a string, an integer (default 5) and a locked query, runs one step
-    ' a timer tick while it is open, and gives back whether OK was taken.
+    ' a timer tick while it is open (then cancels it), and gives back whether OK was taken.
     Private Shared Function ShowWithSteps(ByVal col As SearchColumnQueryCollection, ByVal ParamArray steps() As Action(Of frmQueryCriteria)) As Boolean
         Dim sc As New SearchCriteria
         Dim intStep As Integer = 0
@@ -26,8 +26,12 @@ Public Class SearchCriteriaTests
         sc.LanguageCode = "en-us"
         sc.SearchQueryCriteriaCollection = col
         AddHandler t.Tick, Sub()
-                               If intStep < steps.Length Then steps(intStep)(sc.SearchCriteriaFormObject)
-                               intStep += 1
+                               If intStep < steps.Length Then
+                                   steps(intStep)(sc.SearchCriteriaFormObject)
+                                   intStep += 1
+                               Else
+                                   sc.SearchCriteriaFormObject.DialogResult = DialogResult.Cancel
+                               End If
                            End Sub
         t.Start()
         sc.ShowSearchForm(blnResult, col)

@@ -27,9 +27,14 @@ Public Class SearchFormTests
 
     Private Shared Function ShowWith(ByVal sf As SearchForm, ByVal act As Action(Of Form)) As Integer
         Dim t As New Timer With {.Interval = 300}
+        Dim blnActed As Boolean = False
         AddHandler t.Tick, Sub()
-                               t.Stop()
-                               act(sf.SearchFormObject)
+                               If blnActed Then
+                                   sf.SearchFormObject.DialogResult = DialogResult.Abort
+                               Else
+                                   blnActed = True
+                                   act(sf.SearchFormObject)
+                               End If
                            End Sub
         t.Start()
         Dim intRow As Integer = sf.ShowSearchForm()
@@ -74,6 +79,18 @@ Public Class SearchFormTests
     Public Sub CancelReturnsMinusOne()
         Dim sf As SearchForm = NewSearchForm()
         Assert.Equal(-1, ShowWith(sf, Sub(frm) Find(Of Button)(frm, "btnCancel").PerformClick()))
+    End Sub
+
+    <Fact>
+    Public Sub AutoAdjustFitsEveryColumnToItsText()
+        Dim sf As SearchForm = NewSearchForm()
+        Dim intWidths() As Integer = Nothing
+        sf.AutoAdjustAllColumnWidth = True
+        ShowWith(sf, Sub(frm)
+                         intWidths = Find(Of DataGrid)(frm, "dgSearch").TableStyles(0).GridColumnStyles.Cast(Of DataGridColumnStyle)().Select(Function(c) c.Width).ToArray()
+                         Find(Of Button)(frm, "btnCancel").PerformClick()
+                     End Sub)
+        Assert.All(intWidths, Sub(w) Assert.InRange(w, 10, 60))
     End Sub
 
 End Class

@@ -173,8 +173,11 @@ Public Class TextEditBoxTests
         AddHandler tb.OnSearchCriteriaActiviated, Sub(s, e) strCriteria = e.SearchColumnQueries.Item(0).QueryOperator & " " & e.SearchColumnQueries.Item(0).QueryValue
         RunOnForm(tb, Sub(txt, btnOther)
                           Dim t As New Timer With {.Interval = 200}
+                          Dim intTicks As Integer = 0
                           AddHandler t.Tick, Sub()
+                                                 intTicks += 1
                                                  For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                                     If intTicks > 25 AndAlso frm.Modal Then frm.DialogResult = DialogResult.Abort
                                                      If frm.Name = "frmQueryCriteria" AndAlso frm.Visible Then
                                                          CType(frm.Controls.Find("dgCriteria", True)(0), DataGrid)(0, 2) = "C%"
                                                          CType(frm.Controls.Find("btnOK", True)(0), Button).PerformClick()
@@ -194,6 +197,20 @@ Public Class TextEditBoxTests
                           Assert.Equal("Cherry (3.00)", tb.LabelText)
                       End Sub)
         Assert.Equal("LIKE C%", strCriteria)
+    End Sub
+
+    <Fact>
+    Public Sub InnerEventsArePassedOnUnderTheirOwnNames()
+        Dim tb As New TextEditBox
+        Dim strRaised As String = ""
+        AddHandler tb.TextEditBoxTextAutoSizeChanged, Sub(s, e) strRaised &= "AutoSize "
+        AddHandler tb.TextEditBoxTextAcceptsTabChanged, Sub(s, e) strRaised &= "AcceptsTab "
+        AddHandler tb.LabelDescriptionTextChanged, Sub(s, e) strRaised &= "LabelText "
+        ' Mono's TextBox never raises AutoSizeChanged, so its handler is called as the event would.
+        GetType(TextEditBox).GetMethod("txtEdit_AutoSizeChanged", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tb, New Object() {tb.Controls("txtEdit"), EventArgs.Empty})
+        tb.TextBoxAcceptsTab = Not tb.TextBoxAcceptsTab
+        tb.LabelText = "described"
+        Assert.Equal("AutoSize AcceptsTab LabelText ", strRaised)
     End Sub
 
 End Class
