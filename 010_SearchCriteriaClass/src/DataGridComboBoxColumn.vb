@@ -56,8 +56,4 @@ Public Class DataGridComboBoxColumn
         End With
     End Sub
 
-    Protected Overrides Function Commit(ByVal dataSource As CurrencyManager, ByVal rowNum As Integer) As Boolean
-        Return True
-    End Function
-
 End Class
