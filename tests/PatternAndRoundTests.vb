@@ -59,6 +59,8 @@ Public Class PatternAndRoundTests
         Assert.ThrowsAny(Of Exception)(Function() New NumRound().RoundValue(1.0, 2, 0, RoundingPolicy.Manual))
         Dim nr As New NumRound
         Assert.ThrowsAny(Of Exception)(Sub() nr.DecimalRoundUpValue = 0)
+        ' The recorded error does not stop a later full rounding.
+        Assert.Equal(1.5, nr.FullRoundValue(1.445, 1))
     End Sub
 
 End Class

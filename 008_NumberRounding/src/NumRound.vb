@@ -739,6 +739,9 @@ Public Class NumRound
 
             dblTmp = Math.Abs(dblInput)
 
+            ' An error recorded by an earlier call must not stop this one.
+            Me.m_LastException = Nothing
+
             ' Counts decimal digits by scaling until no fraction is left, so 2.375 gives 3.
             Do Until Math.Floor(dblTmp) = dblTmp
 
@@ -762,9 +765,6 @@ Public Class NumRound
                 ' that.
                 dblTmp = RoundValue(dblTmp, intCount, intDecimalRoundUpValue, RoundPolicy)
 
-                ' m_LastException is cleared only in InitialVar. An exception recorded by any
-                ' earlier call on this instance therefore also stops the loop after one step, and
-                ' the input comes back unrounded.
                 If Not Me.m_LastException Is Nothing Then Exit Do
 
                 intCount -= 1
