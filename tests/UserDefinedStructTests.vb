@@ -28,6 +28,9 @@ Public Class UserDefinedStructTests
         Assert.False(CType(queries, IList).Contains("Code"))
         Assert.Equal(1, queries.Count)
         Assert.Equal(0, styles.Count)
+        Assert.Equal(1, CType(queries, IList).Add(New SearchColumnQuery("Name", "Name")))
+        styles.Add(New SearchGridColumnStyle)
+        Assert.Equal(1, CType(styles, IList).Add(New SearchGridColumnStyle))
     End Sub
 
 End Class

@@ -34,11 +34,10 @@ Public Class SearchColumnQuery
 
 #Region "Variables Declaration"
     ''' <summary>
-    ''' The QueryOperator setter searches this space-separated text for a substring. A value such as
-    ''' "NOT LIKE" is accepted because that text occurs here; the words are never split into
-    ''' separate entries.
+    ''' The QueryOperator setter accepts a value only when it equals one whole entry of this
+    ''' "|"-separated list, so "NOT LIKE" is accepted and "LIK" or "= <" is not.
     ''' </summary>
-    Const m_cstrQueryOperator As String = "= < <= > >= <> LIKE NOT LIKE IN NOT IN ANY SOME ALL EXISTS"
+    Const m_cstrQueryOperator As String = "=|<|<=|>|>=|<>|LIKE|NOT LIKE|IN|NOT IN|ANY|SOME|ALL|EXISTS"
     Dim m_strFieldName, m_strDisplayName, m_strDefaultValue, m_strQueryOperator, m_strQueryValue As String
     Dim m_typQueryColumn As enumColumnDataType
     Dim m_blnLoadCapFromResourceXML As Boolean
@@ -88,12 +87,13 @@ Public Class SearchColumnQuery
             Return m_strQueryOperator
         End Get
         Set(ByVal Value As String)
-            ' Nothing is ignored and the current operator stays. Any other value is accepted when
-            ' it occurs anywhere in the list, with both sides upper-cased, and it is stored
-            ' upper-cased, so "like" becomes "LIKE". A value that is not found throws
+            ' Nothing is ignored and the current operator stays. An empty value, which the criteria
+            ' dialog hands back for a row left without an operator, clears it. Any other value is
+            ' accepted when it equals an entry of the list, ignoring case, and it is stored
+            ' upper-cased, so "like" becomes "LIKE". A value that is not listed throws
             ' ArgumentException and leaves the operator unchanged.
             If Not Value Is Nothing Then
-                If m_cstrQueryOperator.ToUpper.IndexOf(Value.ToUpper) >= 0 Then
+                If Value.Equals(String.Empty) OrElse Array.IndexOf(m_cstrQueryOperator.Split(CChar("|")), Value.ToUpper) >= 0 Then
                     m_strQueryOperator = Value.ToUpper
                 Else
                     Throw New ArgumentException("Invalid Query Operator")
@@ -300,7 +300,7 @@ Public Class SearchColumnQueryCollection
             If value Is Nothing Then
                 Return -1
             End If
-            m_ArrayList.Add(CObj(value))
+            Return m_ArrayList.Add(CObj(value))
         Catch ex As Exception
             Return -1
         End Try

@@ -266,7 +266,7 @@ Public Class SearchGridColumnStyleCollection
             If value Is Nothing Then
                 Return -1
             End If
-            m_ArrayList.Add(CObj(value))
+            Return m_ArrayList.Add(CObj(value))
         Catch ex As Exception
             Return -1
         End Try
