@@ -25,9 +25,8 @@ Public Class LangXMLDataSet
       Dim DS As DataSet = New DataSet()
       Try
 
-         ' The name argument is stored in Namespace, not DataSetName. Every wrapper passes
-         ' "LangCapDS".
-         DS.Namespace = strDataSetName
+         ' Every wrapper passes "LangCapDS" as the name.
+         DS.DataSetName = strDataSetName
          ' Auto uses an inline schema or DiffGram when one is present and otherwise infers tables
          ' and columns from the elements. Table names, column names and types therefore come from
          ' the document. A string argument is taken as a file path or URL.
@@ -47,7 +46,7 @@ Public Class LangXMLDataSet
    Public Overloads Shared Function GetDataSetFromXML(ByVal strmXML As Stream, Optional ByVal strDataSetName As String = "LangCapDS") As DataSet
       Dim DS As DataSet = New DataSet()
       Try
-         DS.Namespace = strDataSetName
+         DS.DataSetName = strDataSetName
          ' Reading starts at the stream's current position and advances it. The stream is not
          ' closed here, so the caller keeps ownership and must reposition it before reading it
          ' again.
@@ -63,7 +62,7 @@ Public Class LangXMLDataSet
    Public Overloads Shared Function GetDataSetFromXML(ByVal rdXML As XmlReader, Optional ByVal strDataSetName As String = "LangCapDS") As DataSet
       Dim DS As DataSet = New DataSet()
       Try
-         DS.Namespace = strDataSetName
+         DS.DataSetName = strDataSetName
          ' Reading starts at the reader's current node and advances it. The reader is not closed
          ' here, and the caller keeps ownership of it.
          DS.ReadXml(rdXML, XmlReadMode.Auto)
@@ -78,7 +77,7 @@ Public Class LangXMLDataSet
    Public Overloads Shared Function GetDataSetFromXML(ByVal trXML As TextReader, Optional ByVal strDataSetName As String = "LangCapDS") As DataSet
       Dim DS As DataSet = New DataSet()
       Try
-         DS.Namespace = strDataSetName
+         DS.DataSetName = strDataSetName
          ' The text reader is consumed from its current position and is not closed here, and the
          ' caller keeps ownership of it.
          DS.ReadXml(trXML, XmlReadMode.Auto)
@@ -186,7 +185,7 @@ Public Class LangXMLDataSet
             ' The path is carried in the exception's FileName property. FileNotFoundException
             ' derives from IOException, so catching IOException covers this case as well as the
             ' other file overloads.
-            Throw New FileNotFoundException("Source XML File: {0} not found !", strXMLFile)
+            Throw New FileNotFoundException(String.Format("Source XML File: {0} not found !", strXMLFile), strXMLFile)
          End If
 
          DS = GetDataSetFromXML(strXMLFile, "LangCapDS")

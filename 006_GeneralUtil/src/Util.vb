@@ -43,7 +43,9 @@ Imports System.Text
 
 		Try
 
-			strR = System.Security.Principal.WindowsIdentity.GetCurrent.Name.Substring(System.Security.Principal.WindowsIdentity.GetCurrent.Name.LastIndexOf("\") + 1)
+			Using objIdentity As System.Security.Principal.WindowsIdentity = System.Security.Principal.WindowsIdentity.GetCurrent
+				strR = objIdentity.Name.Substring(objIdentity.Name.LastIndexOf("\") + 1)
+			End Using
 
 		Catch ex As Exception
 			strR = ""
@@ -77,6 +79,7 @@ End Class
 			End If
 
 			key.SetValue(ValueName, Value)
+			key.Close()
 		Catch ex As Exception
 			intRtn = -1
 		End Try
@@ -93,13 +96,14 @@ End Class
 			intRtn = 0
 			Dim Data As Object
 
-			Dim key As Microsoft.Win32.RegistryKey = ParentKey.OpenSubKey(SubKey, True)
+			Dim key As Microsoft.Win32.RegistryKey = ParentKey.OpenSubKey(SubKey, False)
 			If key Is Nothing Then
 				' A missing key leaves Value unchanged and reports -1.
 				Throw New Exception("The registry key doesn't exist")
 			End If
 			' A missing value name still reports 0 and sets Value to Nothing.
 			Data = key.GetValue(ValueName)
+			key.Close()
 
 			Value = Data
 		Catch ex As Exception
