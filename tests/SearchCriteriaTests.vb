@@ -83,7 +83,7 @@ Public Class SearchCriteriaTests
     Public Sub CaptionXMLSetsTextsToolTipsAndFontSize()
         Dim strFile As String = Path.GetTempFileName()
         Dim rows() As String = {"frmDemo|FORM_FONTSIZE|12|", "frmDemo|frmDemo|Demo form|", "frmDemo|gboBox|Box|", "frmDemo|btnA|Button A|Press A",
-                                "frmDemo|lblB|Label B|", "frmDemo|tabMain.pgOne|Page one|First page", "frmDemo|sbMain.StatusBarPanel(0)|Ready|State"}
+                                "frmDemo|lblB|Label B|", "frmDemo|tabMain.pgOne|Page one|First page", "frmDemo|sbMain.StatusBarPanel(0)|Ready|State", "frmQueryCriteria|frmQueryCriteria|Pick rows|"}
         File.WriteAllText(strFile, "<LangCapDS>" & String.Concat(rows.Select(Function(r) String.Format("<langcaption><LangCode>en-us</LangCode><ContainerName>{0}</ContainerName><IdentityName>{1}</IdentityName><TextMSG>{2}</TextMSG><ToolTip>{3}</ToolTip></langcaption>", r.Split("|"c)))) & "</LangCapDS>")
         Dim frm As New Form With {.Name = "frmDemo"}
         Dim gbo As New GroupBox With {.Name = "gboBox"}, btnA As New Button With {.Name = "btnA"}
@@ -91,19 +91,32 @@ Public Class SearchCriteriaTests
         Dim tabMain As New TabControl With {.Name = "tabMain"}, pgOne As New TabPage With {.Name = "pgOne"}
         Dim sbMain As New StatusBar With {.Name = "sbMain"}, sbp As New StatusBarPanel
         Dim ttp As New ToolTip
+        Dim sc As New SearchCriteria With {.ShowMSG = False}
         gbo.Controls.Add(btnA)
         pnl.Controls.Add(lblB)
         tabMain.TabPages.Add(pgOne)
         sbMain.Panels.Add(sbp)
         frm.Controls.AddRange(New Control() {gbo, pnl, tabMain, sbMain})
+        Dim strBadFile As String = Path.GetTempFileName()
         Try
-            Dim objLangCap As New LangCapXML(strFile, "en-us")
+            ' A failed load is recorded, then the good file is loaded through the property.
+            File.WriteAllText(strBadFile, "<LangCapDS>")
+            Dim objLangCap As New LangCapXML(strBadFile, "en-us")
+            Assert.NotNull(objLangCap.ErrorException)
+            objLangCap.LanguageXMLFile = strFile
             objLangCap.FormObject = frm
             objLangCap.ToolTipControl = ttp
             objLangCap.LoadControlResourceText()
             Assert.Null(objLangCap.ErrorException)
+            ' The criteria dialog shows the caller's captions over its own.
+            sc.LangCapXMLFile = strFile
+            sc.LanguageCode = "en-us"
+            sc.SearchCriteriaFormObject.Show()
+            Assert.Equal("Pick rows", sc.SearchCriteriaFormObject.Text)
+            sc.SearchCriteriaFormObject.Close()
         Finally
             File.Delete(strFile)
+            File.Delete(strBadFile)
         End Try
         Assert.Equal(12.0F, frm.Font.Size)
         Assert.Equal("Demo form|Box|Button A|Label B|Page one|Ready", String.Join("|", frm.Text, gbo.Text, btnA.Text, lblB.Text, pgOne.Text, sbp.Text))

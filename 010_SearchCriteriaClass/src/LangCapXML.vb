@@ -83,10 +83,10 @@ Imports ErrorLogFile.ErrorLogFile
                 ' recorded in ErrorException.
                 EstablishDataSet()
             Else
-                Throw New System.IO.FileNotFoundException("Source XML File: {0} not found !", m_strXMLFile)
+                Throw New System.IO.FileNotFoundException(String.Format("Source XML File: {0} not found !", m_strXMLFile), m_strXMLFile)
             End If
         Else
-            Throw New System.IO.FileNotFoundException("Invalid Source XML Filename: {0} !", m_strXMLFile)
+            Throw New System.IO.FileNotFoundException(String.Format("Invalid Source XML Filename: {0} !", m_strXMLFile), m_strXMLFile)
         End If
 
         m_strLangCode = strLangCode
@@ -103,10 +103,10 @@ Imports ErrorLogFile.ErrorLogFile
             If System.IO.File.Exists(m_strXMLFile) Then
                 EstablishDataSet()
             Else
-                Throw New System.IO.FileNotFoundException("Source XML File: {0} not found !", m_strXMLFile)
+                Throw New System.IO.FileNotFoundException(String.Format("Source XML File: {0} not found !", m_strXMLFile), m_strXMLFile)
             End If
         Else
-            Throw New System.IO.FileNotFoundException("Invalid Source XML Filename: {0} !", m_strXMLFile)
+            Throw New System.IO.FileNotFoundException(String.Format("Invalid Source XML Filename: {0} !", m_strXMLFile), m_strXMLFile)
         End If
     End Sub
 
@@ -144,8 +144,8 @@ Imports ErrorLogFile.ErrorLogFile
 
     ''' <summary>
     ''' This is the only way a caller learns of a failure in loading or applying text, so check it
-    ''' after construction and after LoadControlResourceText. It holds the first failure only, and
-    ''' nothing in this class clears it after construction.
+    ''' after construction and after LoadControlResourceText. It holds the first failure only;
+    ''' each load of a file or stream clears it first.
     ''' </summary>
     ReadOnly Property ErrorException() As System.Exception
         Get
@@ -183,10 +183,10 @@ Imports ErrorLogFile.ErrorLogFile
                 If System.IO.File.Exists(m_strXMLFile) Then
                     EstablishDataSet()
                 Else
-                    Throw New System.IO.FileNotFoundException("Source XML File: {0} not found !", m_strXMLFile)
+                    Throw New System.IO.FileNotFoundException(String.Format("Source XML File: {0} not found !", m_strXMLFile), m_strXMLFile)
                 End If
             Else
-                Throw New System.IO.FileNotFoundException("Invalid Source XML Filename: {0} !", m_strXMLFile)
+                Throw New System.IO.FileNotFoundException(String.Format("Invalid Source XML Filename: {0} !", m_strXMLFile), m_strXMLFile)
             End If
         End Set
 
@@ -222,6 +222,7 @@ Imports ErrorLogFile.ErrorLogFile
 
     Private Sub EstablishDataSet()
         Try
+            m_objException = Nothing
             ' The old DataSet is disposed first so a reload never leaves two sets alive. If the
             ' load then fails, m_DS remains Nothing.
             If Not m_DS Is Nothing Then
@@ -246,6 +247,7 @@ Imports ErrorLogFile.ErrorLogFile
 
     Private Sub EstablishDataSetFromStream()
         Try
+            m_objException = Nothing
             If Not m_DS Is Nothing Then
                 m_DS.Dispose()
                 m_DS = Nothing

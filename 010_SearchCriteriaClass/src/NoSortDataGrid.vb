@@ -22,7 +22,7 @@ Public Class NoSortDataGrid
             End If
         Catch ex As Exception
             ' If the hit test fails, the press is handled normally.
-            MyBase.OnMouseDown(e)
+            If hti Is Nothing Then MyBase.OnMouseDown(e)
         End Try
     End Sub
 End Class

@@ -202,11 +202,12 @@ Private Const m_cstrSelfErrorLogFileName As String = "ErrorLog.log"
         ' Four-digit year, month abbreviation in the current culture, then two-digit day.
         sbTmp.Append(String.Format("{0:yyyyMMMdd}", Date.Now))
 
-        ' With a caller file name, the result is the date prefix plus that name with no folder
-        ' added. Without one, it is the TEMP folder plus the date prefix plus "ErrorLog.log".
+        ' With a caller file name, the date prefix goes before its file name, in the caller's
+        ' folder if it names one. Without one, it is the TEMP folder plus the date prefix plus
+        ' "ErrorLog.log".
         If Not m_strErrorLogFile.Equals(String.Empty) Then
-            sbTmp.Append(m_strErrorLogFile)
-            strErrorLogFile = sbTmp.ToString
+            sbTmp.Append(System.IO.Path.GetFileName(m_strErrorLogFile))
+            strErrorLogFile = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(m_strErrorLogFile), sbTmp.ToString)
         Else
             sbTmp.Append(m_cstrSelfErrorLogFileName)
             strErrorLogFile = GeneralUtil.FileUtil.FilePath(strLogFilePath, sbTmp.ToString)

@@ -33,7 +33,7 @@ Partial Public Class frmQueryCriteria
     Private Const m_cstrLangCapIdentityCol As String = "LangCapIdentity"
 
     ' Query operator value list
-    Private Const m_cstrQueryOperator As String = "=|<|<=|>|>=|<>|LIKE|NOT LIKE|ANY|SOME|ANY|IN|NOT IN|EXISTS"
+    Private Const m_cstrQueryOperator As String = "=|<|<=|>|>=|<>|LIKE|NOT LIKE|ANY|SOME|ALL|IN|NOT IN|EXISTS"
 
     ' Language Caption XML file path
     Private m_strLangXMLFile As String = ""
@@ -413,10 +413,10 @@ Partial Public Class frmQueryCriteria
         Try
             For Each objTBStyle In dgCriteria.TableStyles
                 For Each objColStyle In objTBStyle.GridColumnStyles
-                    If objColStyle.GetType.ToString.Equals("DataGridEnableTextBoxColumn") Then
+                    If objColStyle.GetType.Name.Equals("DataGridEnableTextBoxColumn") Then
                         RemoveHandler CType(objColStyle, DataGridEnableTextBoxColumn).CheckCellEnabled, AddressOf Me.SetEnableValues
                     End If
-                    If objColStyle.GetType.ToString.Equals("DataGridComboBoxColumn") Then
+                    If objColStyle.GetType.Name.Equals("DataGridComboBoxColumn") Then
                         RemoveHandler CType(objColStyle, DataGridComboBoxColumn).CheckCellEnabled, AddressOf Me.SetEnableValues
                     End If
                 Next
@@ -662,9 +662,10 @@ Partial Public Class frmQueryCriteria
 
             Me.AcceptButton = btnOK
 
-            ' Load always reapplies control captions from the embedded resource, whatever
-            ' LangCaptionFile holds, and refills m_DSSelfLang.
+            ' Load reapplies control captions from the embedded resource, which refills
+            ' m_DSSelfLang, then those of LangCaptionFile when it is set.
             GetControlsResourceText()
+            If Not m_strLangXMLFile Is Nothing AndAlso Not m_strLangXMLFile.Equals(String.Empty) Then GetControlsResourceText(m_strLangXMLFile)
 
             ' Auto resize column
             AutoSizeCol(0)
@@ -710,12 +711,12 @@ Partial Public Class frmQueryCriteria
                 ' empty value passes, whatever its operator.
                 If strQueryOpr.Equals(String.Empty) Then
                     If Not strQueryValue.Equals(String.Empty) Then
-                        ' Set error provider
-                        errProvider.SetError(dgCriteria, GetLangTextMSG(m_DSSelfLang, m_strLangCode, Me.Name, "EmptyOperatorMSG", "langcaption"))
                         ' Column 1 is the operator and column 2 is the value. These positions
                         ' follow the style order in SetupTableStyle.
                         Me.dgCriteria.CurrentCell = New DataGridCell(intListIdx, 1)
                         Me.dgCriteria.Focus()
+                        ' Set error provider after the move, whose CurrentCellChanged clears it
+                        errProvider.SetError(dgCriteria, GetLangTextMSG(m_DSSelfLang, m_strLangCode, Me.Name, "EmptyOperatorMSG", "langcaption"))
                         blnContinue = False
                         Exit For
                     End If
@@ -735,12 +736,12 @@ Partial Public Class frmQueryCriteria
                                     ' Integer.Parse follows the current culture and allows no
                                     ' decimals or group separators, so "12.5" and "1,000"
                                     ' fail. A value outside Int32, such as 3000000000, raises
-                                    ' OverflowException. That exception is not caught here, so
-                                    ' the outer handler returns False without setting an error
-                                    ' message.
+                                    ' OverflowException and is refused the same way.
                                     intCheckValue = Integer.Parse(strQueryValue)
                                 Catch ex As FormatException
                                     objErrNumber = ex
+                                    blnError = True
+                                Catch ex As OverflowException
                                     blnError = True
                                 End Try
                             Case enumColumnDataType.NumericType
@@ -769,9 +770,9 @@ Partial Public Class frmQueryCriteria
                         End Select
 
                         If blnError Then
-                            errProvider.SetError(dgCriteria, GetLangTextMSG(m_DSSelfLang, m_strLangCode, Me.Name, "InvalidCiteriaValueMSG", "langcaption"))
                             Me.dgCriteria.Focus()
                             Me.dgCriteria.CurrentCell = New DataGridCell(intListIdx, 2)
+                            errProvider.SetError(dgCriteria, GetLangTextMSG(m_DSSelfLang, m_strLangCode, Me.Name, "InvalidCiteriaValueMSG", "langcaption"))
                             blnContinue = False
                             Exit For
                         End If
@@ -810,6 +811,8 @@ Partial Public Class frmQueryCriteria
                             Try
                                 intValue = Integer.Parse(CStr(Me.dgCriteria.Item(intCheckRow, 2)))
                             Catch ex As FormatException
+                                blnError = True
+                            Catch ex As OverflowException
                                 blnError = True
                             End Try
                         Case enumColumnDataType.NumericType
@@ -941,37 +944,34 @@ Partial Public Class frmQueryCriteria
             Dim tableName As String = CType(dgCriteria.DataSource, DataTable).TableName
             Dim rowCount As Integer = CType(dgCriteria.DataSource, DataTable).Rows.Count
 
-            ' create a graphics surface
-            Dim g As Graphics = Graphics.FromHwnd(dgCriteria.Handle)
-
-            ' create a stringFormat object.  This will be used 
+            ' create a graphics surface, and a stringFormat object.  This will be used 
             'to measure the strings to get right dimension
-            Dim sF As New StringFormat(StringFormatFlags.NoClip Or StringFormatFlags.NoWrap Or StringFormatFlags.FitBlackBox)
+            Using g As Graphics = Graphics.FromHwnd(dgCriteria.Handle), sF As New StringFormat(StringFormatFlags.NoClip Or StringFormatFlags.NoWrap Or StringFormatFlags.FitBlackBox)
 
-            Dim row As Integer = 0
-            Dim autoWidth As Single = 0
+                Dim row As Integer = 0
+                Dim autoWidth As Single = 0
 
-            ' iterate through the rows in the column, 
-            ' setting auto width to the maximum cell width
-            Dim sizeF As SizeF
-            While row < rowCount
-                ' Only cell text is measured, not the header, so the column can end up
-                ' narrower than its caption.
-                sizeF = g.MeasureString(dgCriteria(row, col).ToString(), dgCriteria.Font, 500, sF)
+                ' iterate through the rows in the column, 
+                ' setting auto width to the maximum cell width
+                Dim sizeF As SizeF
+                While row < rowCount
+                    ' Only cell text is measured, not the header, so the column can end up
+                    ' narrower than its caption.
+                    sizeF = g.MeasureString(dgCriteria(row, col).ToString(), dgCriteria.Font, 500, sF)
 
-                If (sizeF.Width + 2 > autoWidth) Then
-                    ' The 2 pixels are a margin. For example, text measuring 120.4 wide gives
-                    ' 122.4, which CInt rounds to a width of 122.
-                    autoWidth = sizeF.Width + 2
-                End If
-                row += 1
-            End While
+                    If (sizeF.Width + 2 > autoWidth) Then
+                        ' The 2 pixels are a margin. For example, text measuring 120.4 wide gives
+                        ' 122.4, which CInt rounds to a width of 122.
+                        autoWidth = sizeF.Width + 2
+                    End If
+                    row += 1
+                End While
 
-            ' Dispose the graphics object
-            g.Dispose()
+                ' set the column width to autoWidth
+                dgCriteria.TableStyles(tableName).GridColumnStyles(col).Width = CInt(autoWidth)
 
-            ' set the column width to autoWidth
-            dgCriteria.TableStyles(tableName).GridColumnStyles(col).Width = CInt(autoWidth)
+            ' Dispose the graphics and stringFormat objects
+            End Using
         Catch
         End Try
     End Sub
