@@ -93,4 +93,58 @@ Public Class SearchFormTests
         Assert.All(intWidths, Sub(w) Assert.InRange(w, 10, 60))
     End Sub
 
+    <Fact>
+    Public Sub CaptionFileOfTheCallerNamesTheDialog()
+        Dim strFile As String = Path.GetTempFileName()
+        Dim strCaption As String = Nothing
+        File.WriteAllText(strFile, "<LangCapDS><langcaption><LangCode>en-us</LangCode><ContainerName>frmSearch</ContainerName><IdentityName>frmSearch</IdentityName><TextMSG>Find a customer</TextMSG><ToolTip /></langcaption></LangCapDS>")
+        Dim sf As SearchForm = NewSearchForm()
+        sf.LangCapXMLFile = strFile
+        sf.LanguageCode = "en-us"
+        ShowWith(sf, Sub(frm)
+                         strCaption = frm.Text
+                         Find(Of Button)(frm, "btnCancel").PerformClick()
+                     End Sub)
+        File.Delete(strFile)
+        Assert.Equal("Find a customer", strCaption)
+    End Sub
+
+    <Fact>
+    Public Sub DisposedSearchLeavesTheTableDeletable()
+        Dim dt As New DataTable("Customers")
+        dt.Columns.Add("Code", GetType(String))
+        dt.Rows.Add("A01")
+        dt.AcceptChanges()
+        Dim sf As New SearchForm
+        sf.SearchTable = dt
+        sf.Dispose()
+        dt.Rows(0).Delete()
+        Assert.Equal(DataRowState.Deleted, dt.Rows(0).RowState)
+    End Sub
+
+    <Fact>
+    Public Sub KeyTrapColumnWritesTheTypedText()
+        Dim dt As New DataTable("T")
+        Dim grid As New DataGrid
+        Dim ts As New DataGridTableStyle With {.MappingName = "T"}
+        Dim col As New DataGridKeyTrapTextBoxColumn With {.MappingName = "Code"}
+        Dim frm As New Form
+        dt.Columns.Add("Code", GetType(String))
+        dt.Rows.Add("A01")
+        dt.Rows.Add("B02")
+        ts.GridColumnStyles.Add(col)
+        grid.TableStyles.Add(ts)
+        grid.DataSource = dt
+        frm.Controls.Add(grid)
+        AddHandler frm.Shown, Sub()
+                                  grid.Focus()
+                                  grid.CurrentCell = New DataGridCell(1, 0)
+                                  TypeText(col.KeyTrapTextBox, "Z")
+                                  grid.CurrentCell = New DataGridCell(0, 0)
+                                  frm.DialogResult = DialogResult.Cancel
+                              End Sub
+        frm.ShowDialog()
+        Assert.Equal("A01|Z", String.Join("|", dt.Rows(0)(0), dt.Rows(1)(0)))
+    End Sub
+
 End Class

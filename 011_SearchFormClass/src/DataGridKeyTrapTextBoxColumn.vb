@@ -36,6 +36,12 @@
         _keyTrapTextBox.BorderStyle = Windows.Forms.BorderStyle.None
         ' Leaving hides the box and repaints, so the cell shows its value again.
         AddHandler _keyTrapTextBox.Leave, AddressOf LeaveKeyTrapTextBox
+        ' A change of the text marks the cell as edited, so that Commit writes it.
+        AddHandler _keyTrapTextBox.TextChanged, AddressOf KeyTrapTextBoxTextChanged
+    End Sub
+
+    Private Sub KeyTrapTextBoxTextChanged(ByVal sender As Object, ByVal e As EventArgs)
+        _isEditing = True
     End Sub
 
     ' On leave:
@@ -91,6 +97,8 @@
             _keyTrapTextBox.Height = Me.TextBox.Height
             _keyTrapTextBox.Width = Me.TextBox.Width
             _keyTrapTextBox.Text = Me.TextBox.Text
+            ' Copying the cell's own text is no edit.
+            _isEditing = False
             ' Hidden so only the overlay takes keystrokes.
             Me.TextBox.Visible = False
 

@@ -280,11 +280,12 @@ Partial Public Class SearchForm : Inherits MarshalByRefObject : Implements IDisp
 
     ''' <summary>
     ''' All errors are swallowed here. After this call, the setters and methods that reach
-    ''' m_frmSearch throw a null reference.
+    ''' m_frmSearch throw a null reference, and the table's RowDeleted is no longer handled.
     ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
 
         Try
+            m_dTable = Nothing
             If Not m_frmSearch Is Nothing Then
                 m_frmSearch.Dispose()
                 m_frmSearch = Nothing
@@ -360,10 +361,10 @@ Partial Public Class SearchForm : Inherits MarshalByRefObject : Implements IDisp
         ' ErrorLogFile must not be Nothing here, because .Equals on it would throw. Inside
         ' ClassErrorHandle, that throw is swallowed and nothing is logged.
         If Not m_strErrorLogFile.Equals(String.Empty) Then
-            ' The date is prefixed to the whole ErrorLogFile value, and the result is not
-            ' joined to TEMP.
-            objSB.Append(m_strErrorLogFile)
-            strResult = objSB.ToString()
+            ' The date is prefixed to the file name of ErrorLogFile, in the folder that it names,
+            ' and the result is not joined to TEMP.
+            objSB.Append(Path.GetFileName(m_strErrorLogFile))
+            strResult = Path.Combine(Path.GetDirectoryName(m_strErrorLogFile), objSB.ToString())
         Else
             objSB.Append(m_cstrSelfErrorLogFileName)
             strResult = GeneralUtil.FileUtil.FilePath(strTempPath, objSB.ToString())

@@ -247,9 +247,10 @@ Imports GetDBFieldValue.GetDBFieldValue
         Try
             Cursor = Cursors.AppStarting
             Me.AcceptButton = btnOK
-            ' Captions are loaded here from the embedded resource on every load, whatever
-            ' LangCaptionFile holds.
+            ' Captions are loaded here from the embedded resource on every load, then from
+            ' LangCaptionFile when it is set.
             GetControlsResourceText()
+            If Not m_strLangXMLFile Is Nothing AndAlso Not m_strLangXMLFile.Equals(String.Empty) Then GetControlsResourceText(m_strLangXMLFile)
             ' Set after the captions load, so a non-empty SearchDesc overrides the localized label
             ' text.
             If Not m_strSearchDesc.Equals(String.Empty) Then
@@ -528,7 +529,7 @@ Imports GetDBFieldValue.GetDBFieldValue
                 ' Styles are matched to table columns by position. Only styles marked
                 ' ColAdjAutoSize are resized.
                 For intLoop = 0 To intSearchColGridStyleCount - 1
-                    If intLoop <= intDGCount Then
+                    If intLoop < intDGCount Then
                         objColGridStyle = SearchColumnGridStyleCollection(intLoop)
                         If objColGridStyle.ColumnAdjustment = UserDefinedStruct.enumColumnAdjustment.AutoColumnAdjustment Then
                             AutoSizeCol(intLoop)
@@ -592,13 +593,14 @@ Imports GetDBFieldValue.GetDBFieldValue
 
             Next
 
-            objGraphics.Dispose()
-
             ' Needs a table style named after the DataTable's TableName. With no rows, maxw stays
             ' 0 and the column width is set to 0.
             dgSearch.TableStyles(strTableName).GridColumnStyles(col).Width = maxw
         Catch ex As Exception
 
+        Finally
+            If Not objGraphics Is Nothing Then objGraphics.Dispose()
+            If Not objStringF Is Nothing Then objStringF.Dispose()
         End Try
 
     End Sub
