@@ -121,8 +121,8 @@ Public Class TextEditBoxTests
     Private Shared Function LookupBox() As TextEditBox
         Dim tb As New TextEditBox
         Dim styles As New SearchGridColumnStyleCollection
-        styles.Add(New SearchGridColumnStyle("Code", "Code", HorizontalAlignment.Left, enumColumnAdjustment.UserDefinedColumnAdjustment, 60, "", True))
-        styles.Add(New SearchGridColumnStyle("Name", "Name", HorizontalAlignment.Left, enumColumnAdjustment.UserDefinedColumnAdjustment, 120, "", False, True))
+        styles.Add(New SearchGridColumnStyle("0", "Code", HorizontalAlignment.Left, enumColumnAdjustment.UserDefinedColumnAdjustment, 60, "", True))
+        styles.Add(New SearchGridColumnStyle("Name", "Name", HorizontalAlignment.Left, enumColumnAdjustment.UserDefinedColumnAdjustment, 120, "", True, True))
         tb.AllowSearchOrFileDialogFunction = enumSearchableField.IsSearchable
         tb.HasDescriptionField = True
         tb.DataSourceType = enumDataSourceType.DataTable
@@ -141,6 +141,13 @@ Public Class TextEditBoxTests
                           EnterAndLeave(txt, btnOther, "b02")
                           Assert.Equal("B02", txt.Text)
                           Assert.Equal("Banana (0.25)", tb.LabelText)
+                          ' A named output column after a numeric one is searched too, and a
+                          ' description column shows its value in its format.
+                          tb.LabelDescOutputLayout = ""
+                          tb.SearchColumnStyleCollection.Add(New SearchGridColumnStyle("Price", "Price", HorizontalAlignment.Right, enumColumnAdjustment.UserDefinedColumnAdjustment, 60, "0.000", False, True))
+                          EnterAndLeave(txt, btnOther, "cherry")
+                          Assert.Equal("C03", txt.Text)
+                          Assert.Equal("Cherry 3.000", tb.LabelText)
                           EnterAndLeave(txt, btnOther, "Z99")
                           Assert.Equal("", tb.LabelText)
                       End Sub)
@@ -153,10 +160,24 @@ Public Class TextEditBoxTests
         Dim strMissing As String = strFile & ".missing"
         Dim tb As New TextEditBox
         tb.AllowSearchOrFileDialogFunction = enumSearchableField.OpenFileDialog
+        tb.ShowErrorIndicator = False
         Try
             RunOnForm(tb, Sub(txt, btnOther)
+                              Dim btnSearch As Control = tb.Controls("btnSearch")
+                              Dim t As New Timer With {.Interval = 300}
+                              Assert.InRange(btnSearch.Right, btnSearch.Width, tb.Width)
                               EnterAndLeave(txt, btnOther, strFile)
                               Assert.Equal(New String() {strFile}, tb.FileNameList.Cast(Of String)().ToArray())
+                              ' Cancelling the file dialog leaves the box as it was.
+                              AddHandler t.Tick, Sub()
+                                                     For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                                         If frm.Modal AndAlso frm IsNot tb.FindForm() Then frm.DialogResult = DialogResult.Cancel
+                                                     Next
+                                                 End Sub
+                              t.Start()
+                              CType(btnSearch, Button).PerformClick()
+                              t.Dispose()
+                              Assert.Equal(strFile, txt.Text)
                               EnterAndLeave(txt, btnOther, strFile & ";" & strMissing)
                           End Sub)
             Assert.Equal(strMissing & " :- The file does not exist.", tb.LastValidateErrorMSG)
@@ -197,6 +218,11 @@ Public Class TextEditBoxTests
                           Assert.Equal("Cherry (3.00)", tb.LabelText)
                       End Sub)
         Assert.Equal("LIKE C%", strCriteria)
+        ' The finished search no longer holds the table's rows back from deletion.
+        Dim dt As DataTable = CType(tb.DataSource, DataTable)
+        dt.AcceptChanges()
+        dt.Rows(0).Delete()
+        Assert.Equal(DataRowState.Deleted, dt.Rows(0).RowState)
     End Sub
 
     <Fact>

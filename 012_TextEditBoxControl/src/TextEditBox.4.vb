@@ -610,7 +610,7 @@ Partial Public Class TextEditBox
         End Set
     End Property
 
-    <Description("File dialog box filter selection e.g.: txt files (*.txt)|*.txt|All files (*.*)|*.*"), Category("Control Setting"), DefaultValue(False), Browsable(True)> Public Property FileDialogFileFilter() As String
+    <Description("File dialog box filter selection e.g.: txt files (*.txt)|*.txt|All files (*.*)|*.*"), Category("Control Setting"), DefaultValue(""), Browsable(True)> Public Property FileDialogFileFilter() As String
         Get
             Return OpenFileDialog.Filter
         End Get
@@ -645,7 +645,7 @@ Partial Public Class TextEditBox
 
 #Region " Error Indicator "
 
-    <Description("Whether show errror when selected file not exist during the control is file dialog input"), Category("Control Setting"), DefaultValue(""), Browsable(True)> Public Property ShowErrorWhenSelectedFileNotExist() As Boolean
+    <Description("Whether show errror when selected file not exist during the control is file dialog input"), Category("Control Setting"), DefaultValue(True), Browsable(True)> Public Property ShowErrorWhenSelectedFileNotExist() As Boolean
         Get
             Return m_blnShowErrorWhenFileNotExist
         End Get

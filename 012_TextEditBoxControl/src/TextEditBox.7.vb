@@ -511,9 +511,10 @@ BrowsableAttribute(True), DefaultValue(enumSearchableField.NotSearchable)> _
                 .lblDesc.Height = .txtEdit.Height
                 .lblDesc.Top = .txtEdit.Top
 
-                ' With the error indicator off nothing is reserved, so the text box takes the
-                ' full width and the label starts right after it. The 24 and 34 values leave
-                ' room for the error provider icon when there is no button.
+                ' With the error indicator off only a visible button is reserved for, so without
+                ' one the text box takes the full width and the label starts right after it.
+                ' The 24 and 34 values leave room for the error provider icon when there is no
+                ' button.
                 If m_blnShowErrorIndicator = True Then
                     If .btnSearch.Visible = True Then
                         intIcoWidth = .btnSearch.Width + 24
@@ -524,6 +525,8 @@ BrowsableAttribute(True), DefaultValue(enumSearchableField.NotSearchable)> _
                             intIcoWidth = 24
                         End If
                     End If
+                ElseIf .btnSearch.Visible = True Then
+                    intIcoWidth = .btnSearch.Width
                 End If
 
 
@@ -798,9 +801,9 @@ BrowsableAttribute(True), DefaultValue(enumSearchableField.NotSearchable)> _
         Dim intLop As Integer
 
         Try
-            ' The dialog result is not checked. The list is rebuilt by BuildUpFileList, and
-            ' then the current dialog selection is appended.
-            OpenFileDialog.ShowDialog()
+            ' A cancelled dialog leaves the box as it was. Otherwise the list is rebuilt by
+            ' BuildUpFileList, and then the current dialog selection is appended.
+            If OpenFileDialog.ShowDialog() <> DialogResult.OK Then Exit Sub
 
             m_strDialogFileNames = BuildUpFileList()
             'Get file name

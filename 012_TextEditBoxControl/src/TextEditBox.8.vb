@@ -124,6 +124,8 @@ Partial Public Class TextEditBox
                     ' A numeric field name is taken as a column index.
                     If IsNumeric(strValue) = True Then
                         jCol = CInt(strValue)
+                    Else
+                        jCol = -1
                     End If
                     If dt.Rows.Count > 0 Then
                         EstablishSearchAction = False
@@ -226,6 +228,7 @@ Partial Public Class TextEditBox
                 ' Focus returns to the text box whether or not a row was chosen.
                 txtEdit.Focus()
                 Me.Cursor = Cursors.Default
+                SearchFormObject.Dispose()
                 SearchFormObject = Nothing
             Catch ex1 As Exception
             End Try
@@ -610,6 +613,7 @@ Partial Public Class TextEditBox
         Dim srhGrdColStyle As SearchGridColumnStyle
         Dim i As Integer
         Dim strValue As String = String.Empty
+        Dim objValue As Object
         Dim sb As System.Text.StringBuilder
         sb = New System.Text.StringBuilder(255)
         Try
@@ -628,12 +632,15 @@ Partial Public Class TextEditBox
                             ' A numeric field name is a column index, and other text is a column
                             ' name.
                             If IsNumeric(.TableFieldName) Then
-                                strValue = GetDBFieldString(dt.Rows(m_SearchedRow).Item(Integer.Parse(.TableFieldName)))
+                                objValue = dt.Rows(m_SearchedRow).Item(Integer.Parse(.TableFieldName))
                             Else
-                                strValue = GetDBFieldString(dt.Rows(m_SearchedRow).Item(.TableFieldName))
+                                objValue = dt.Rows(m_SearchedRow).Item(.TableFieldName)
                             End If
+                            strValue = GetDBFieldString(objValue)
+                            ' The format is applied to the field's own value, so "0.00" reaches a
+                            ' number and "dd/MM/yyyy" a date.
                             If Not (.ColumnFormat.Equals(String.Empty)) Then
-                                sb.Append(String.Format("{0:" + .ColumnFormat + "}", strValue))
+                                sb.Append(String.Format("{0:" + .ColumnFormat + "}", objValue))
                             Else
                                 sb.Append(strValue)
                             End If

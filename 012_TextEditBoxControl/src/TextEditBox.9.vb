@@ -39,6 +39,7 @@ Partial Public Class TextEditBox
         Dim iRow As Integer
         Dim iCol As Integer
         Dim strOut As String = String.Empty
+        Dim objOut As Object
         Dim sbMsg As StringBuilder
         sbMsg = New StringBuilder(255)
 
@@ -62,19 +63,18 @@ Partial Public Class TextEditBox
                             ' A numeric TableFieldName is read as a column position, so "2" reads
                             ' the third column. Anything else is read as a column name.
                             If IsNumeric(.TableFieldName) Then
-                                strOut = GetDBFieldString( _
-                                        dt.Rows(m_SearchedRow).Item( _
-                                        Integer.Parse(.TableFieldName)))
+                                objOut = dt.Rows(m_SearchedRow).Item( _
+                                        Integer.Parse(.TableFieldName))
                             Else
-                                strOut = GetDBFieldString( _
-                                        dt.Rows(m_SearchedRow).Item( _
-                                        .TableFieldName))
+                                objOut = dt.Rows(m_SearchedRow).Item( _
+                                        .TableFieldName)
                             End If
+                            strOut = GetDBFieldString(objOut)
 
-                            'format if got setting
+                            'format if got setting, on the field's own value
                             If Not .ColumnFormat.Equals(String.Empty) Then
                                 sbMsg.Append(String.Format("{0:" & _
-                                        .ColumnFormat & "}", strOut))
+                                        .ColumnFormat & "}", objOut))
                             Else
                                 sbMsg.Append(strOut)
                             End If
@@ -463,7 +463,7 @@ Partial Public Class TextEditBox
                                             If .txtEdit.SelectionStart = intTempExpChkIdx + 1 Then
                                                 intTempCharLength = (txtEdit.Text.Length - 1) - intTempExpChkIdx
 
-                                                If intTempCharLength > intTempExpChkIdx Then
+                                                If intTempCharLength > 0 Then
                                                     If txtEdit.Text.IndexOf("+", intTempExpChkIdx, _
                                                                     intTempCharLength) >= 0 Or _
                                                                         txtEdit.Text.IndexOf("-", _
@@ -477,15 +477,20 @@ Partial Public Class TextEditBox
                                                 e.Handled = True
                                                 Exit Sub
                                             End If
+                                        ElseIf .txtEdit.SelectionStart <> intTempExpChkIdx + 1 Then
+                                            ' The text ends with the E, so only the place after
+                                            ' it takes a sign.
+                                            e.Handled = True
+                                            Exit Sub
                                         End If
                                     End If
                                 End If
-                            ' The exponent letter is refused when the same letter is already
-                            ' present, when the box is empty, or at position 0. So it always
-                            ' follows at least one character.
+                            ' The exponent letter is refused when an exponent letter of either case
+                            ' is already present, when the box is empty, or at position 0. So it
+                            ' always follows at least one character.
                             Case e.KeyChar.Equals("e"c) And Not Char.IsControl(e.KeyChar) Or _
                                     e.KeyChar.Equals("E"c) And Not Char.IsControl(e.KeyChar)
-                                If txtEdit.Text.IndexOf(e.KeyChar) >= 0 Then
+                                If txtEdit.Text.ToUpper.IndexOf("E") >= 0 Then
                                     e.Handled = True
                                     Exit Sub
                                 Else
