@@ -1,8 +1,8 @@
-Imports GeneralUtilsPrc
-Imports FontUtilPrc
+Imports GeneralUtil
+Imports FontUtility
 Imports LoadLangXMLToDataSet
 Imports UserDefinedStruct
-Imports EditSearchForm
+Imports SearchFormClass
 Imports UserDefineEnum
 Imports System.Drawing.Drawing2D
 Imports System.Data.SqlClient

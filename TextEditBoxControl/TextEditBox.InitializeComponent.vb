@@ -1,21 +1,13 @@
 Imports SearchCriteriaClass
 Imports UserDefinedStruct
 Imports UserDefineEnum
-Imports UserDefineEnum.DateFormatEnum
-Imports UserDefineEnum.TimeFormatEnum
-Imports UserDefineEnum.SearchCriteriaEnum
-Imports UserDefineEnum.DataDictionaryFileNameEnum
-Imports UserDefineEnum.FileAccessEnum
-Imports UserDefineEnum.ControlMode
 Imports FillStringPattern
 Imports System.ComponentModel
 Imports System.Drawing.Drawing2D
 Imports SearchFormClass
-Imports FontUtil
+Imports FontUtility
 Imports GeneralUtil
 Imports NumberRounding
-Imports UserDefinedStruct.SearchFormStruct
-Imports NumberRounding.RoundTypeEnum
 
 
 Partial Public Class TextEditBox

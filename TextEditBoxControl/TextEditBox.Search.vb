@@ -15,9 +15,9 @@ Imports System.Windows.Forms.Design
 Imports System.Drawing
 
 Imports GetDBFieldValue.GetDBFieldValue
-Imports FontUtil.FontUtil
+Imports FontUtility.FontUtilityClass
 Imports ErrorLogFile.ErrorLogFile
-Imports GeneralUtil.ClsGeneralUtil
+Imports GeneralUtil
 Imports UserDefinedStruct
 Imports UserDefineEnum
 Imports SearchCriteriaClass

@@ -6,7 +6,7 @@ Imports System.ComponentModel.Design
 Imports System.Windows.Forms
 Imports SearchFormClass
 Imports UserDefinedStruct
-Imports FontUtil
+Imports FontUtility
 Imports SearchCriteriaClass
 Imports GetDBFieldValue.GetDBFieldValue
 Imports ErrorLogFile

@@ -7,8 +7,8 @@ Imports System.Windows.Forms
 Imports System.Windows.Forms.Design
 Imports System.Drawing.Printing
 
-Imports GeneralUtil.GeneralUtil
-Imports FontUtil.FontControl
+Imports GeneralUtil
+Imports FontUtility.FontUtilityClass
 Imports UserDefinedStruct
 Imports UserDefineEnum
 Imports SearchFormClass
@@ -16,7 +16,7 @@ Imports SearchCriteriaClass
 Imports StringArrayList
 Imports LoadLangXMLToDataSet
 Imports LoadLangXMLToDataSet.LangXMLDataSet
-Imports GetDBFieldValue.DBFieldValue
+Imports GetDBFieldValue.GetDBFieldValue
 Imports FillStringPattern
 
 Imports NumberRounding
