@@ -5,8 +5,7 @@ Imports System.Text
 Imports System.Data.SqlClient
 Imports System.Windows.Forms
 Imports LoadLangXMLToDataSet
-Imports GeneralUtil.clsGeneralUtil
-Imports UserDefinedStruct.clsSearchCriteria
+Imports GeneralUtil
 Imports SearchCriteriaClass.NoKeyUpCombo
 Imports SearchCriteriaClass.NoSortDataGrid
 

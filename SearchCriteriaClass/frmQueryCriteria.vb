@@ -2,7 +2,6 @@ Imports System.IO
 Imports System.Text
 Imports System.Resources
 Imports GetDBFieldValue.GetDBFieldValue
-Imports FontUtil.FontUtil
 Imports LoadLangXMLToDataSet
 Imports LoadLangXMLToDataSet.LangXMLDataSet
 Imports UserDefinedStruct
