@@ -6,13 +6,9 @@ Imports System.Windows.Forms
 Imports System.Drawing
 Imports System.IO
 Imports System.Text
-Imports LoadLangXMLToDataSet.LoadLanguageFile
-Imports GetDBFieldValue.DBFieldValue
+Imports LoadLangXMLToDataSet.LangXMLDataSet
+Imports GetDBFieldValue.GetDBFieldValue
 Imports GeneralUtil.FileUtil
-Imports GeneralUtil.StringUtil
-Imports GeneralUtil.ObjectUtil
-Imports GeneralUtil.DBLang
-Imports GeneralUtil.DBUtil
 Imports GeneralUtil.SystemUtil
 
 #End Region
