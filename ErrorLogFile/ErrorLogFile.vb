@@ -27,10 +27,10 @@ Public Class ErrorLogFile
     '''::初始化這個class.
     ''' </summary>
     ''' <remarks>
-    '''::InitIalVar()
+    '''::InitialVar()
     ''' </remarks>
     Public Sub New()
-        Call InitIalVar()
+        Call InitialVar()
     End Sub
     ''' <summary>
     '''::初始化這個class.
@@ -41,7 +41,7 @@ Public Class ErrorLogFile
     ''' </remarks>
     Public Sub New(ByVal strLogFileName As String)
         ' The defaults must be set first so that the given file name is not overwritten by
-        ' InitIalVar.
+        ' InitialVar.
         Me.New()
         ' A Nothing name raises a NullReferenceException from Trim here.
         m_strLogFileName = strLogFileName.Trim
@@ -166,7 +166,6 @@ Public Class ErrorLogFile
     Public Sub WriteToErrorLog()
         Dim blnAPP As Boolean
         Dim sb As System.Text.StringBuilder = Nothing
-        Dim strTemp As String
         Dim objSW As StreamWriter = Nothing
 
         Try
@@ -203,8 +202,7 @@ Public Class ErrorLogFile
                 sb = Nothing
 
                 '寫入區塊3:分隔線
-                strTemp = "".PadLeft(80, "-"c)
-                objSW.WriteLine(strTemp)
+                objSW.WriteLine("".PadLeft(80, "-"c))
             Else
                 ' This is thrown only to reach the Catch below, so an empty name sets LastError
                 ' instead of reaching the caller.
@@ -240,7 +238,6 @@ Public Class ErrorLogFile
     Public Sub WriteMSGToLog()
         Dim blnAPP As Boolean
         Dim sb As System.Text.StringBuilder = Nothing
-        Dim strTemp As String
         Dim objSW As StreamWriter = Nothing
 
         Try
@@ -424,9 +421,9 @@ Public Class ErrorLogFile
     '''::初始化變數.
     ''' </summary>
     ''' <remarks>
-    '''::InitIalVar()
+    '''::InitialVar()
     ''' </remarks>
-    Private Sub InitIalVar()
+    Private Sub InitialVar()
         m_strLogFileName = ""
         m_LastErrCode = 0
         m_ex = Nothing
