@@ -274,7 +274,7 @@ Public Class StringList
     ''' </summary>
     Private Property _Item(ByVal index As Integer) As Object Implements System.Collections.IList.Item
         Get
-            Return CType(m_ArrayList(index), String)
+            Return m_ArrayList(index)
         End Get
         Set(ByVal value As Object)
             If value Is Nothing Then
@@ -286,7 +286,7 @@ Public Class StringList
                 Exit Property
             End If
 
-            m_ArrayList(index) = CType(value, String)
+            m_ArrayList(index) = value
         End Set
     End Property
 
