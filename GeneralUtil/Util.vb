@@ -2,7 +2,7 @@ Imports System.Text
 ''' <summary>
 ''' SystemUtil class
 ''' This class contains the following methods:
-''' Public Funciton GetEnvVariable(ByVal strEnv As String) as String
+''' Public Function GetEnvVariable(ByVal strEnv As String) as String
 ''' Public Function GetWinUserLoginName() as String
 ''' </summary>
 <Serializable()>Public Class SystemUtil
@@ -15,21 +15,21 @@ Imports System.Text
 	''' <remarks>if not found, return ""</remarks>
 	Public Shared Function GetEnvVariable(ByVal strEnv As String) As String
 
-		Dim strR As String = ""
+		Dim strResult As String = ""
 
 		Try
 
 			' An unset variable yields Nothing here. The "" default applies only when the call
 			' throws.
-			strR = System.Environment.GetEnvironmentVariable(strEnv)
+			strResult = System.Environment.GetEnvironmentVariable(strEnv)
 
 		Catch ex As Exception
 
-			strR = ""
+			strResult = ""
 
 		End Try
 
-		Return strR
+		Return strResult
 
 	End Function
 
@@ -39,19 +39,19 @@ Imports System.Text
 	''' </summary>
 	''' <returns>login user name, if error return ""</returns>
 	Public Shared Function GetWinUserLoginName() As String
-		Dim strR As String = ""
+		Dim strResult As String = ""
 
 		Try
 
 			Using objIdentity As System.Security.Principal.WindowsIdentity = System.Security.Principal.WindowsIdentity.GetCurrent
-				strR = objIdentity.Name.Substring(objIdentity.Name.LastIndexOf("\") + 1)
+				strResult = objIdentity.Name.Substring(objIdentity.Name.LastIndexOf("\") + 1)
 			End Using
 
 		Catch ex As Exception
-			strR = ""
+			strResult = ""
 		End Try
 
-		Return strR
+		Return strResult
 	End Function
 
 
@@ -129,8 +129,8 @@ End Class
 	''' </summary>
 	Public Shared Function FilePath(ByVal strPath As String, ByVal strFile As String) As String
 
-		Dim strR As String = ""
-		Dim strbR As New StringBuilder
+		Dim strResult As String = ""
+		Dim sbResult As New StringBuilder
 
 		Try
 
@@ -142,28 +142,28 @@ End Class
 			' "C:\data\" gives the same without doubling the separator.
 			If String.Compare(strPath.Substring(strPath.Length - 1, 1), m_cstrPCPathSign) <> 0 Then
 
-				strbR.Append(strPath)
-				strbR.Append(m_cstrPCPathSign)
-				strbR.Append(strFile)
+				sbResult.Append(strPath)
+				sbResult.Append(m_cstrPCPathSign)
+				sbResult.Append(strFile)
 
 			Else
 
-				strbR.Append(strPath)
-				strbR.Append(strFile)
+				sbResult.Append(strPath)
+				sbResult.Append(strFile)
 
 			End If
 
-			strR = strbR.ToString.Trim
+			strResult = sbResult.ToString.Trim
 
 		Catch ex As Exception
 
-			strR = ""
+			strResult = ""
 
 		Finally
 
 			Try
 
-				strbR = Nothing
+				sbResult = Nothing
 
 			Catch ex As Exception
 
@@ -171,7 +171,7 @@ End Class
 
 		End Try
 
-		Return strR
+		Return strResult
 
 	End Function
 
