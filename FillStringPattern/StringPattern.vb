@@ -30,15 +30,15 @@ End Enum
     ''' "(xxx) xxx-xxxx" gives "(123) 456-7890".
     ''' </summary>
     Private Function PatternFill(ByVal strIn As String, ByVal strPattern As String, ByVal FillDirect As FillStringDirection) As String
-        Dim hasIN As Boolean
+        Dim blnTookInput As Boolean
         Dim pLen As Integer = 0
         Dim inLen As Integer = 0
         Dim pIndex As Integer = 0
         Dim inIndex As Integer = 0
         Dim ResultText As String = ""
-        Dim plag As Boolean = True
+        Dim blnContinue As Boolean = True
         Dim direction As Boolean = True
-        Dim RBuilder As New StringBuilder(255)
+        Dim sbResult As New StringBuilder(255)
 
         Try
             pLen = strPattern.Length
@@ -59,52 +59,52 @@ End Enum
                         inIndex = inLen - 1
                         direction = False
                 End Select
-                While (plag)
+                While (blnContinue)
                     ' This check runs before any Substring so that no index is read out of range.
                     ' Running out of either the mask or the input ends the main walk.
                     If ((pIndex < 0) Or (pIndex >= pLen) Or (inIndex < 0) Or (inIndex >= inLen)) Then
-                        plag = False
+                        blnContinue = False
                     End If
-                    If (plag = True) Then
-                        hasIN = True
+                    If (blnContinue = True) Then
+                        blnTookInput = True
                         ' The comparison is lower-cased, so "X" works as a mask symbol just like
                         ' "x".
                         Select Case (strPattern.Substring(pIndex, 1).ToLower)
                             Case cstrX
                                 If (direction = True) Then
-                                    RBuilder.Append(strIn.Substring(inIndex, 1))
+                                    sbResult.Append(strIn.Substring(inIndex, 1))
                                 Else
-                                    RBuilder.Insert(0, strIn.Substring(inIndex, 1))
+                                    sbResult.Insert(0, strIn.Substring(inIndex, 1))
                                 End If
                             Case cstrAMPD
                                 If (direction = True) Then
-                                    RBuilder.Append(strIn.Substring(inIndex, 1).ToUpper)
+                                    sbResult.Append(strIn.Substring(inIndex, 1).ToUpper)
                                 Else
-                                    RBuilder.Insert(0, strIn.Substring(inIndex, 1).ToUpper)
+                                    sbResult.Insert(0, strIn.Substring(inIndex, 1).ToUpper)
                                 End If
                             Case cstrEX
                                 If (direction = True) Then
-                                    RBuilder.Append(strIn.Substring(inIndex, 1).ToLower)
+                                    sbResult.Append(strIn.Substring(inIndex, 1).ToLower)
                                 Else
-                                    RBuilder.Insert(0, strIn.Substring(inIndex, 1).ToLower)
+                                    sbResult.Insert(0, strIn.Substring(inIndex, 1).ToLower)
                                 End If
                             Case Else
                                 If (direction = True) Then
-                                    RBuilder.Append(strPattern.Substring(pIndex, 1))
+                                    sbResult.Append(strPattern.Substring(pIndex, 1))
                                 Else
-                                    RBuilder.Insert(0, strPattern.Substring(pIndex, 1))
+                                    sbResult.Insert(0, strPattern.Substring(pIndex, 1))
                                 End If
                                 ' A literal takes no input, so only pIndex moves on for it.
-                                hasIN = False
+                                blnTookInput = False
                         End Select
                         If (direction = True) Then
                             pIndex = pIndex + 1
-                            If (hasIN = True) Then
+                            If (blnTookInput = True) Then
                                 inIndex = inIndex + 1
                             End If
                         Else
                             pIndex = pIndex - 1
-                            If (hasIN = True) Then
+                            If (blnTookInput = True) Then
                                 inIndex = inIndex - 1
                             End If
                         End If
@@ -114,27 +114,27 @@ End Enum
                             ' the mask ran out first, the rest of the input is dropped: "12345"
                             ' with "xx-xx" gives "12-34".
                             If ((inIndex < 0) Or (inIndex >= inLen)) Then
-                                plag = True
-                                While (plag)
-                                    If ((pIndex < 0) Or (pIndex >= pLen)) Then plag = False
-                                    If (plag = True) Then
+                                blnContinue = True
+                                While (blnContinue)
+                                    If ((pIndex < 0) Or (pIndex >= pLen)) Then blnContinue = False
+                                    If (blnContinue = True) Then
                                         ' Copies literals up to the next mask symbol and stops
                                         ' there. So "12" with "xx-xx" gives "12-", not "12-xx".
                                         If (Not strPattern.Substring(pIndex, 1).ToLower.Equals(cstrX) And Not strPattern.Substring(pIndex, 1).ToLower.Equals(cstrAMPD) And Not strPattern.Substring(pIndex, 1).ToLower.Equals(cstrEX)) Then
                                             If (direction = True) Then
-                                                RBuilder.Append(strPattern.Substring(pIndex, 1))
+                                                sbResult.Append(strPattern.Substring(pIndex, 1))
                                             Else
-                                                RBuilder.Insert(0, strPattern.Substring(pIndex, 1))
+                                                sbResult.Insert(0, strPattern.Substring(pIndex, 1))
                                             End If
                                         Else
-                                            plag = False
+                                            blnContinue = False
                                         End If
                                         If (direction = True) Then
                                             pIndex = pIndex + 1
-                                            If (hasIN = True) Then inIndex = inIndex + 1
+                                            If (blnTookInput = True) Then inIndex = inIndex + 1
                                         Else
                                             pIndex = pIndex - 1
-                                            If (hasIN = True) Then inIndex = inIndex - 1
+                                            If (blnTookInput = True) Then inIndex = inIndex - 1
                                         End If
                                     End If
                                 End While
@@ -142,7 +142,7 @@ End Enum
                         End If
                     End If
                 End While
-                ResultText = RBuilder.ToString
+                ResultText = sbResult.ToString
             Else
                 ResultText = strIn
             End If
@@ -151,8 +151,8 @@ End Enum
             ResultText = strIn
         Finally
             Try
-                If (Not RBuilder Is Nothing) Then RBuilder.Remove(0, RBuilder.Length)
-                RBuilder = Nothing
+                If (Not sbResult Is Nothing) Then sbResult.Remove(0, sbResult.Length)
+                sbResult = Nothing
             Catch
             End Try
         End Try
@@ -163,15 +163,15 @@ End Enum
     ''' Example: "(123) 456-7890" with "(xxx) xxx-xxxx" gives "1234567890".
     ''' </summary>
     Private Function UnPatternFill(ByVal strIn As String, ByVal strPattern As String, ByVal FillDirect As FillStringDirection) As String
-        Dim hasIN As Boolean
+        Dim blnTookInput As Boolean
         Dim pLen As Integer = 0
         Dim inLen As Integer = 0
         Dim pIndex As Integer = 0
         Dim inIndex As Integer = 0
         Dim ResultText As String = ""
-        Dim plag As Boolean = True
+        Dim blnContinue As Boolean = True
         Dim direction As Boolean = True
-        Dim RBuilder As New StringBuilder(255)
+        Dim sbResult As New StringBuilder(255)
 
         Try
             pLen = strPattern.Length
@@ -187,73 +187,73 @@ End Enum
                         inIndex = inLen - 1
                         direction = False
                 End Select
-                While (plag)
-                    If ((pIndex < 0) Or (pIndex >= pLen) Or (inIndex < 0) Or (inIndex >= inLen)) Then plag = False
-                    If (plag = True) Then
-                        hasIN = True
+                While (blnContinue)
+                    If ((pIndex < 0) Or (pIndex >= pLen) Or (inIndex < 0) Or (inIndex >= inLen)) Then blnContinue = False
+                    If (blnContinue = True) Then
+                        blnTookInput = True
                         Select Case (strPattern.Substring(pIndex, 1).ToLower)
                             Case cstrX
                                 If (direction = True) Then
-                                    RBuilder.Append(strIn.Substring(inIndex, 1))
+                                    sbResult.Append(strIn.Substring(inIndex, 1))
                                 Else
-                                    RBuilder.Insert(0, strIn.Substring(inIndex, 1))
+                                    sbResult.Insert(0, strIn.Substring(inIndex, 1))
                                 End If
                             Case cstrAMPD
                                 If (direction = True) Then
                                     ' & and ! still force the case here, so stripping does not
                                     ' bring back the original case.
-                                    RBuilder.Append(strIn.Substring(inIndex, 1).ToUpper)
+                                    sbResult.Append(strIn.Substring(inIndex, 1).ToUpper)
                                 Else
-                                    RBuilder.Insert(0, strIn.Substring(inIndex, 1).ToUpper)
+                                    sbResult.Insert(0, strIn.Substring(inIndex, 1).ToUpper)
                                 End If
                             Case cstrEX
                                 If (direction = True) Then
-                                    RBuilder.Append(strIn.Substring(inIndex, 1).ToLower)
+                                    sbResult.Append(strIn.Substring(inIndex, 1).ToLower)
                                 Else
-                                    RBuilder.Insert(0, strIn.Substring(inIndex, 1).ToLower)
+                                    sbResult.Insert(0, strIn.Substring(inIndex, 1).ToLower)
                                 End If
                             Case Else
                                 If (direction = True) Then
                                     ' An input character that matches the literal, ignoring case,
                                     ' is dropped. A character that differs is kept in lower case.
                                     If (Not strPattern.Substring(pIndex, 1).ToUpper.Equals(strIn.Substring(inIndex, 1).ToUpper)) Then
-                                        RBuilder.Append(strIn.Substring(inIndex, 1).ToLower)
+                                        sbResult.Append(strIn.Substring(inIndex, 1).ToLower)
                                     End If
                                 Else
                                     If (Not strPattern.Substring(pIndex, 1).ToUpper.Equals(strIn.Substring(inIndex, 1).ToUpper)) Then
-                                        RBuilder.Insert(0, strIn.Substring(inIndex, 1).ToLower)
+                                        sbResult.Insert(0, strIn.Substring(inIndex, 1).ToLower)
                                     End If
                                 End If
                         End Select
                         If (direction = True) Then
                             pIndex = pIndex + 1
-                            If (hasIN = True) Then
+                            If (blnTookInput = True) Then
                                 inIndex = inIndex + 1
                             End If
                         Else
                             pIndex = pIndex - 1
-                            If (hasIN = True) Then
+                            If (blnTookInput = True) Then
                                 inIndex = inIndex - 1
                             End If
                         End If
                     Else
                         If ((pIndex >= 0) Or (pIndex < pLen)) Then
                             If ((inIndex < 0) Or (inIndex >= inLen)) Then
-                                plag = True
-                                While (plag)
-                                    If ((pIndex < 0) Or (pIndex >= pLen)) Then plag = False
-                                    If (plag = True) Then
+                                blnContinue = True
+                                While (blnContinue)
+                                    If ((pIndex < 0) Or (pIndex >= pLen)) Then blnContinue = False
+                                    If (blnContinue = True) Then
                                         ' This loop only moves the indexes past the trailing
                                         ' literals and adds nothing to the result.
                                         If (strPattern.Substring(pIndex, 1).ToLower.Equals(cstrX) Or strPattern.Substring(pIndex, 1).ToLower.Equals(cstrAMPD) Or strPattern.Substring(pIndex, 1).ToLower.Equals(cstrEX)) Then
-                                            plag = False
+                                            blnContinue = False
                                         End If
                                         If (direction = True) Then
                                             pIndex = pIndex + 1
-                                            If (hasIN = True) Then inIndex = inIndex + 1
+                                            If (blnTookInput = True) Then inIndex = inIndex + 1
                                         Else
                                             pIndex = pIndex - 1
-                                            If (hasIN = True) Then inIndex = inIndex - 1
+                                            If (blnTookInput = True) Then inIndex = inIndex - 1
                                         End If
                                     End If
                                 End While
@@ -261,7 +261,7 @@ End Enum
                         End If
                     End If
                 End While
-                ResultText = RBuilder.ToString
+                ResultText = sbResult.ToString
             Else
                 ResultText = strIn
             End If
@@ -269,8 +269,8 @@ End Enum
             ResultText = strIn
         Finally
             Try
-                If (Not RBuilder Is Nothing) Then RBuilder.Remove(0, RBuilder.Length)
-                RBuilder = Nothing
+                If (Not sbResult Is Nothing) Then sbResult.Remove(0, sbResult.Length)
+                sbResult = Nothing
             Catch
             End Try
         End Try
