@@ -284,91 +284,51 @@ Public Class NumRound
 
     Public Function GetRoundIntegerValue() As Integer
 
-        Dim dblTmp As Double
-
-        dblTmp = 0
-
-        dblTmp = GetRoundValue(Me.m_dblValue, Me.m_intDecPlace, Me.m_intRoundValue, Me.m_enumRoundPolicy, Me.m_enumRoundBehave)
-
         ' Math.Floor moves negative results away from zero, so a rounded -2.35 comes back as -3.
         ' CInt throws an OverflowException outside the Integer range.
-        Return CInt(Math.Floor(dblTmp))
+        Return CInt(Math.Floor(GetRoundValue(Me.m_dblValue, Me.m_intDecPlace, Me.m_intRoundValue, Me.m_enumRoundPolicy, Me.m_enumRoundBehave)))
 
     End Function
 
     Public Function GetRoundIntegerValue(ByVal dblValue As Double) As Integer
 
-        Dim dblTmp As Double
-
-        dblTmp = 0
-
-        dblTmp = GetRoundValue(dblValue, Me.m_intDecPlace, Me.m_intRoundValue, Me.m_enumRoundPolicy, Me.m_enumRoundBehave)
-
-        Return CInt(Math.Floor(dblTmp))
+        Return CInt(Math.Floor(GetRoundValue(dblValue, Me.m_intDecPlace, Me.m_intRoundValue, Me.m_enumRoundPolicy, Me.m_enumRoundBehave)))
 
     End Function
 
     Public Function GetRoundIntegerValue(ByVal dblInput As Double, ByVal intDecimalPlace As Integer, Optional ByVal intDecimalRoundUpValue As Integer = 5, Optional ByVal RoundPolicy As UserDefineEnum.RoundingPolicy = UserDefineEnum.RoundingPolicy.Controlled, Optional ByVal RoundBehaviour As UserDefineEnum.RoundBehaviour = UserDefineEnum.RoundBehaviour.SimpliedRound) As Integer
 
-        Dim dblTmp As Double
-
-        dblTmp = 0
-
-        dblTmp = GetRoundValue(dblInput, intDecimalPlace, intDecimalRoundUpValue, RoundPolicy, RoundBehaviour)
-
-        Return CInt(Math.Floor(dblTmp))
+        Return CInt(Math.Floor(GetRoundValue(dblInput, intDecimalPlace, intDecimalRoundUpValue, RoundPolicy, RoundBehaviour)))
 
     End Function
 
     Public Function GetRoundLongValue() As Long
 
-        Dim dblTmp As Double
-
-        dblTmp = 0
-
-        dblTmp = GetRoundValue(Me.m_dblValue, Me.m_intDecPlace, Me.m_intRoundValue, Me.m_enumRoundPolicy, Me.m_enumRoundBehave)
-
-        Return CLng(Math.Floor(dblTmp))
+        Return CLng(Math.Floor(GetRoundValue(Me.m_dblValue, Me.m_intDecPlace, Me.m_intRoundValue, Me.m_enumRoundPolicy, Me.m_enumRoundBehave)))
 
     End Function
 
     Public Function GetRoundLongValue(ByVal dblValue As Double) As Long
 
-        Dim dblTmp As Double
-
-        dblTmp = 0
-
-        dblTmp = GetRoundValue(dblValue, Me.m_intDecPlace, Me.m_intRoundValue, Me.m_enumRoundPolicy, Me.m_enumRoundBehave)
-
-        Return CLng(Math.Floor(dblTmp))
+        Return CLng(Math.Floor(GetRoundValue(dblValue, Me.m_intDecPlace, Me.m_intRoundValue, Me.m_enumRoundPolicy, Me.m_enumRoundBehave)))
 
     End Function
 
     Public Function GetRoundLongValue(ByVal dblInput As Double, ByVal intDecimalPlace As Integer, Optional ByVal intDecimalRoundUpValue As Integer = 5, Optional ByVal RoundPolicy As UserDefineEnum.RoundingPolicy = UserDefineEnum.RoundingPolicy.Controlled, Optional ByVal RoundBehaviour As UserDefineEnum.RoundBehaviour = UserDefineEnum.RoundBehaviour.SimpliedRound) As Long
 
-        Dim dblTmp As Double
-
-        dblTmp = 0
-
-        dblTmp = GetRoundValue(dblInput, intDecimalPlace, intDecimalRoundUpValue, RoundPolicy, RoundBehaviour)
-
-        Return CLng(Math.Floor(dblTmp))
+        Return CLng(Math.Floor(GetRoundValue(dblInput, intDecimalPlace, intDecimalRoundUpValue, RoundPolicy, RoundBehaviour)))
 
     End Function
 
     Public Function GetRoundValue() As Double
 
-        Dim dblTmp As Double = GetRoundValue(Me.m_dblValue, Me.m_intDecPlace, Me.m_intRoundValue, Me.m_enumRoundPolicy, Me.m_enumRoundBehave)
-
-        Return dblTmp
+        Return GetRoundValue(Me.m_dblValue, Me.m_intDecPlace, Me.m_intRoundValue, Me.m_enumRoundPolicy, Me.m_enumRoundBehave)
 
     End Function
 
     Public Function GetRoundValue(ByVal dblInput As Double) As Double
 
-        Dim dblTmp As Double = GetRoundValue(dblInput, Me.m_intDecPlace, Me.m_intRoundValue, Me.m_enumRoundPolicy, Me.m_enumRoundBehave)
-
-        Return dblTmp
+        Return GetRoundValue(dblInput, Me.m_intDecPlace, Me.m_intRoundValue, Me.m_enumRoundPolicy, Me.m_enumRoundBehave)
 
     End Function
 
@@ -395,73 +355,37 @@ Public Class NumRound
 
     Public Function RoundIntegerValue() As Integer
 
-        Dim dblTmp As Double
-
-        dblTmp = 0
-
-        dblTmp = RoundValue(Me.m_dblValue, Me.m_intDecPlace, Me.m_intRoundValue, Me.m_enumRoundPolicy)
-
-        Return CInt(Math.Floor(dblTmp))
+        Return CInt(Math.Floor(RoundValue(Me.m_dblValue, Me.m_intDecPlace, Me.m_intRoundValue, Me.m_enumRoundPolicy)))
 
     End Function
 
     Public Function RoundIntegerValue(ByVal dblValue As Double) As Integer
 
-        Dim dblTmp As Double
-
-        dblTmp = 0
-
-        dblTmp = RoundValue(dblValue, Me.m_intDecPlace, Me.m_intRoundValue, Me.m_enumRoundPolicy)
-
-        Return CInt(Math.Floor(dblTmp))
+        Return CInt(Math.Floor(RoundValue(dblValue, Me.m_intDecPlace, Me.m_intRoundValue, Me.m_enumRoundPolicy)))
 
     End Function
 
     Public Function RoundIntegerValue(ByVal dblInput As Double, ByVal intDecimalPlace As Integer, Optional ByVal intDecimalRoundUpValue As Integer = 5, Optional ByVal RoundPolicy As UserDefineEnum.RoundingPolicy = UserDefineEnum.RoundingPolicy.Controlled) As Integer
 
-        Dim dblTmp As Double
-
-        dblTmp = 0
-
-        dblTmp = RoundValue(dblInput, intDecimalPlace, intDecimalRoundUpValue, RoundPolicy)
-
-        Return CInt(Math.Floor(dblTmp))
+        Return CInt(Math.Floor(RoundValue(dblInput, intDecimalPlace, intDecimalRoundUpValue, RoundPolicy)))
 
     End Function
 
     Public Function RoundLongValue() As Long
 
-        Dim dblTmp As Double
-
-        dblTmp = 0
-
-        dblTmp = RoundValue(Me.m_dblValue, Me.m_intDecPlace, Me.m_intRoundValue, Me.m_enumRoundPolicy)
-
-        Return CLng(Math.Floor(dblTmp))
+        Return CLng(Math.Floor(RoundValue(Me.m_dblValue, Me.m_intDecPlace, Me.m_intRoundValue, Me.m_enumRoundPolicy)))
 
     End Function
 
     Public Function RoundLongValue(ByVal dblValue As Double) As Long
 
-        Dim dblTmp As Double
-
-        dblTmp = 0
-
-        dblTmp = RoundValue(dblValue, Me.m_intDecPlace, Me.m_intRoundValue, Me.m_enumRoundPolicy)
-
-        Return CLng(Math.Floor(dblTmp))
+        Return CLng(Math.Floor(RoundValue(dblValue, Me.m_intDecPlace, Me.m_intRoundValue, Me.m_enumRoundPolicy)))
 
     End Function
 
     Public Function RoundLongValue(ByVal dblInput As Double, ByVal intDecimalPlace As Integer, Optional ByVal intDecimalRoundUpValue As Integer = 5, Optional ByVal RoundPolicy As UserDefineEnum.RoundingPolicy = UserDefineEnum.RoundingPolicy.Controlled) As Long
 
-        Dim dblTmp As Double
-
-        dblTmp = 0
-
-        dblTmp = RoundValue(dblInput, intDecimalPlace, intDecimalRoundUpValue, RoundPolicy)
-
-        Return CLng(Math.Floor(dblTmp))
+        Return CLng(Math.Floor(RoundValue(dblInput, intDecimalPlace, intDecimalRoundUpValue, RoundPolicy)))
 
     End Function
 
@@ -486,9 +410,7 @@ Public Class NumRound
         Dim bPositive As Boolean
         Dim dblNormalValue As Double
         Dim dblRoundValue As Double
-        Dim dblMaxValue As Double
         Dim dblMidValue As Double
-        Dim dblMinValue As Double
         Dim lngCount As Long
         Dim dblPower As Double
 
@@ -564,17 +486,17 @@ Public Class NumRound
 
             dblRoundValue = Math.Floor(dblNormalValue + dblMidValue)
 
-            dblNormalValue = CDbl((Math.Floor(dblNormalValue)))
+            dblNormalValue = Math.Floor(dblNormalValue)
 
             ' dblMidValue is never negative, so the rounded value is never below the floor; this
             ' picks the rounded value whenever it moved up.
             If dblRoundValue > dblNormalValue Then
 
-                Me.m_RoundedValue = CDbl((dblRoundValue / dblPower))
+                Me.m_RoundedValue = dblRoundValue / dblPower
 
             Else
 
-                Me.m_RoundedValue = CDbl((dblNormalValue / dblPower))
+                Me.m_RoundedValue = dblNormalValue / dblPower
 
             End If
 
@@ -609,73 +531,37 @@ Public Class NumRound
 
     Public Function FullRoundIntegerValue() As Integer
 
-        Dim dblTmp As Double
-
-        dblTmp = 0
-
-        dblTmp = FullRoundValue(Me.m_dblValue, Me.m_intDecPlace, Me.m_intRoundValue, Me.m_enumRoundPolicy)
-
-        Return CInt(Math.Floor(dblTmp))
+        Return CInt(Math.Floor(FullRoundValue(Me.m_dblValue, Me.m_intDecPlace, Me.m_intRoundValue, Me.m_enumRoundPolicy)))
 
     End Function
 
     Public Function FullRoundIntegerValue(ByVal dblValue As Double) As Integer
 
-        Dim dblTmp As Double
-
-        dblTmp = 0
-
-        dblTmp = FullRoundValue(dblValue, Me.m_intDecPlace, Me.m_intRoundValue, Me.m_enumRoundPolicy)
-
-        Return CInt(Math.Floor(dblTmp))
+        Return CInt(Math.Floor(FullRoundValue(dblValue, Me.m_intDecPlace, Me.m_intRoundValue, Me.m_enumRoundPolicy)))
 
     End Function
 
     Public Function FullRoundIntegerValue(ByVal dblInput As Double, ByVal intDecimalPlace As Integer, Optional ByVal intDecimalRoundUpValue As Integer = 5, Optional ByVal RoundPolicy As UserDefineEnum.RoundingPolicy = UserDefineEnum.RoundingPolicy.Controlled) As Integer
 
-        Dim dblTmp As Double
-
-        dblTmp = 0
-
-        dblTmp = FullRoundValue(dblInput, intDecimalPlace, intDecimalRoundUpValue, RoundPolicy)
-
-        Return CInt(Math.Floor(dblTmp))
+        Return CInt(Math.Floor(FullRoundValue(dblInput, intDecimalPlace, intDecimalRoundUpValue, RoundPolicy)))
 
     End Function
 
     Public Function FullRoundLongValue() As Long
 
-        Dim dblTmp As Double
-
-        dblTmp = 0
-
-        dblTmp = FullRoundValue(Me.m_dblValue, Me.m_intDecPlace, Me.m_intRoundValue, Me.m_enumRoundPolicy)
-
-        Return CLng(Math.Floor(dblTmp))
+        Return CLng(Math.Floor(FullRoundValue(Me.m_dblValue, Me.m_intDecPlace, Me.m_intRoundValue, Me.m_enumRoundPolicy)))
 
     End Function
 
     Public Function FullRoundLongValue(ByVal dblValue As Double) As Long
 
-        Dim dblTmp As Double
-
-        dblTmp = 0
-
-        dblTmp = FullRoundValue(dblValue, Me.m_intDecPlace, Me.m_intRoundValue, Me.m_enumRoundPolicy)
-
-        Return CLng(Math.Floor(dblTmp))
+        Return CLng(Math.Floor(FullRoundValue(dblValue, Me.m_intDecPlace, Me.m_intRoundValue, Me.m_enumRoundPolicy)))
 
     End Function
 
     Public Function FullRoundLongValue(ByVal dblInput As Double, ByVal intDecimalPlace As Integer, Optional ByVal intDecimalRoundUpValue As Integer = 5, Optional ByVal RoundPolicy As UserDefineEnum.RoundingPolicy = UserDefineEnum.RoundingPolicy.Controlled) As Long
 
-        Dim dblTmp As Double
-
-        dblTmp = 0
-
-        dblTmp = FullRoundValue(dblInput, intDecimalPlace, intDecimalRoundUpValue, RoundPolicy)
-
-        Return CLng(Math.Floor(dblTmp))
+        Return CLng(Math.Floor(FullRoundValue(dblInput, intDecimalPlace, intDecimalRoundUpValue, RoundPolicy)))
 
     End Function
 
