@@ -429,12 +429,12 @@ Public Class SearchColumnQueryCollection
 
     Public Property _Item(ByVal index As Integer) As Object Implements System.Collections.IList.Item
         Get
-            Return CType(m_ArrayList.Item(index), SearchColumnQuery)
+            Return m_ArrayList.Item(index)
         End Get
         Set(ByVal value As Object)
             If value Is Nothing Then Exit Property
             If Not TypeOf value Is SearchColumnQuery Then Exit Property
-            m_ArrayList.Item(index) = DirectCast(value, SearchColumnQuery)
+            m_ArrayList.Item(index) = value
         End Set
     End Property
 

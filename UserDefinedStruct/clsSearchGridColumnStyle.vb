@@ -394,12 +394,12 @@ Public Class SearchGridColumnStyleCollection
 
     Public Property _Item(ByVal index As Integer) As Object Implements System.Collections.IList.Item
         Get
-            Return CType(m_ArrayList.Item(index), SearchGridColumnStyle)
+            Return m_ArrayList.Item(index)
         End Get
         Set(ByVal value As Object)
             If value Is Nothing Then Exit Property
             If Not TypeOf value Is SearchGridColumnStyle Then Exit Property
-            m_ArrayList.Item(index) = DirectCast(value, SearchGridColumnStyle)
+            m_ArrayList.Item(index) = value
         End Set
     End Property
 
