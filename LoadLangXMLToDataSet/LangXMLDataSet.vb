@@ -715,14 +715,14 @@ Public Class LangXMLDataSet
             ' Every matching row is added, in the order Select returns them. No match leaves both
             ' lists empty.
             If (dataRows.Length > 0) Then
-               Dim Ndex As Integer = 0
-               While (Ndex <= dataRows.Length - 1)
+               Dim intIndex As Integer = 0
+               While (intIndex <= dataRows.Length - 1)
                   ' Text and tooltip are added in pairs, so index k in both lists always refers to
                   ' the same row. For example, three matching rows give two lists of three items
                   ' each.
-                  arrText.Add(GetDBFieldString(dataRows(Ndex)("TextMSG")))
-                  arrToolTip.Add(GetDBFieldString(dataRows(Ndex)("ToolTip")))
-                  Ndex += 1
+                  arrText.Add(GetDBFieldString(dataRows(intIndex)("TextMSG")))
+                  arrToolTip.Add(GetDBFieldString(dataRows(intIndex)("ToolTip")))
+                  intIndex += 1
                End While
             End If
 
@@ -884,13 +884,13 @@ Public Class LangXMLDataSet
             'Find in the table
             dataRows = tblLangCaption.Select(strFind.ToString())
             If (dataRows.Length > 0) Then
-               Dim Ndex As Integer = 0
-               While (Ndex <= dataRows.Length - 1)
+               Dim intIndex As Integer = 0
+               While (intIndex <= dataRows.Length - 1)
                   ' Text and tooltip are added in pairs, so the same index in both StringLists
                   ' refers to the same row.
-                  slText.Add(GetDBFieldString(dataRows(Ndex)("TextMSG")))
-                  slToolTip.Add(GetDBFieldString(dataRows(Ndex)("ToolTip")))
-                  Ndex += 1
+                  slText.Add(GetDBFieldString(dataRows(intIndex)("TextMSG")))
+                  slToolTip.Add(GetDBFieldString(dataRows(intIndex)("ToolTip")))
+                  intIndex += 1
                End While
             End If
 
