@@ -383,7 +383,7 @@ Public Class LangXMLDataSet
       Dim strFind As StringBuilder = New StringBuilder(255)
       Dim tblLangCaption As DataTable
       Dim dataRows() As DataRow
-      Dim strTextMSG As String
+      Dim strToolTip As String
 
       Try
          strFind.Append("LangCode = '")
@@ -409,18 +409,18 @@ Public Class LangXMLDataSet
          dataRows = tblLangCaption.Select(strFind.ToString())
          If (dataRows.Length > 0) Then
             ' The ToolTip column must exist, or the row indexer throws.
-            strTextMSG = GetDBFieldString(dataRows(0)("ToolTip"))
+            strToolTip = GetDBFieldString(dataRows(0)("ToolTip"))
          Else
-            strTextMSG = String.Empty
+            strToolTip = String.Empty
          End If
 
       Catch ex As Exception
-         strTextMSG = String.Empty
+         strToolTip = String.Empty
          Throw ex
       Finally
          strFind = Nothing
       End Try
-      Return strTextMSG
+      Return strToolTip
    End Function
 
 #End Region
