@@ -545,7 +545,6 @@ Imports ErrorLogFile.ErrorLogFile
         Dim strTranslationTextValue As String
         Dim ex As Exception
         Dim strTextBuilder As New System.Text.StringBuilder
-        Dim i As Integer
 
         Try
             stb = CType(ctl, StatusBar)
@@ -699,7 +698,6 @@ Imports ErrorLogFile.ErrorLogFile
         Dim strTranslationTextValue As String
         Dim strFormName As String
         Dim ex As Exception
-        Dim j As Integer
         Try
             If (Not m_DS Is Nothing) And (Not m_FrmObj Is Nothing) Then
                 strFormName = m_FrmObj.Name.Trim()
