@@ -296,14 +296,14 @@ Imports GetDBFieldValue.GetDBFieldValue
         Dim intCol As Integer
         Dim intRow As Integer
         Dim blnFound As Boolean = False
-        Dim icdtResult As DataTable
+        Dim dtResult As DataTable
         Dim intFoundRow As Integer = -1
 
         intColCount = CType(dgSearch.DataSource, DataTable).Columns.Count
         intRowCount = CType(dgSearch.DataSource, DataTable).Rows.Count
         Try
-            icdtResult = CType(dgSearch.DataSource, DataTable)
-            If icdtResult.Rows.Count > 0 Then
+            dtResult = CType(dgSearch.DataSource, DataTable)
+            If dtResult.Rows.Count > 0 Then
                 ' Columns are searched in the outer loop, so any match in column 0 wins over an
                 ' earlier row that matches only in a later column. The test is a case-insensitive
                 ' prefix match with both sides trimmed, so "ab" matches " ABC". An empty search
@@ -311,7 +311,7 @@ Imports GetDBFieldValue.GetDBFieldValue
                 For intCol = 0 To intColCount - 1
                     For intRow = 0 To intRowCount - 1
 
-                        If GetDBFieldString(icdtResult.Rows(intRow)(intCol)).ToUpper.Trim.StartsWith(strSearch.ToUpper.Trim) Then
+                        If GetDBFieldString(dtResult.Rows(intRow)(intCol)).ToUpper.Trim.StartsWith(strSearch.ToUpper.Trim) Then
                             intFoundRow = intRow
                             blnFound = True
                             Exit For
