@@ -36,7 +36,6 @@ Partial Public Class TextEditBox
     ''' </summary>
     Private Sub GetSearchedResultDesc(ByVal dt As DataTable)
         Dim oSrhColInfo As SearchGridColumnStyle
-        Dim iRow As Integer
         Dim iCol As Integer
         Dim strOut As String = String.Empty
         Dim objOut As Object
@@ -106,9 +105,6 @@ Partial Public Class TextEditBox
     ''' from the same row.
     ''' </summary>
     Private Sub GetSearchedResultValue(ByVal dt As DataTable)
-        Dim oSrhColInfo As SearchGridColumnStyle
-        Dim iRow As Integer
-        Dim iCol As Integer
         Dim strOut As String = String.Empty
         Try
             Cursor = Cursors.AppStarting
@@ -213,7 +209,6 @@ Partial Public Class TextEditBox
         Dim blnWriteToMSGBox As Boolean
         Dim objErrFile As ErrorLogFile.ErrorLogFile
         Dim strMsgCaption As String
-        Dim strMsgDetail As String
         Dim strFullModuleName As String
         Dim strLogFileFullName As String
 

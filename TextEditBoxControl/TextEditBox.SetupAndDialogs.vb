@@ -701,10 +701,10 @@ BrowsableAttribute(True), DefaultValue(enumSearchableField.NotSearchable)> _
         ' ShowSearchForm leaves it True.
         Dim blnSearchActiviated As Boolean
 
-        Dim objSchormSelection As New SearchCriteria()
+        Dim objSearchCriteria As New SearchCriteria()
 
         Try
-            With objSchormSelection
+            With objSearchCriteria
                 .ErrorLogFile = m_strErrorLogFile
                 .GridFont = Me.Font
                 .LangCapXMLFile = m_strLangCapFile
@@ -756,11 +756,11 @@ BrowsableAttribute(True), DefaultValue(enumSearchableField.NotSearchable)> _
             ' Runs on both success and failure: the criteria dialog is always disposed here
             ' and the cursor goes back to Default.
             Try
-                If Not (objSchormSelection Is Nothing) Then
-                    objSchormSelection.Dispose()
+                If Not (objSearchCriteria Is Nothing) Then
+                    objSearchCriteria.Dispose()
                 End If
 
-                objSchormSelection = Nothing
+                objSearchCriteria = Nothing
                 Me.Cursor = Cursors.Default
             Catch
 
@@ -775,16 +775,16 @@ BrowsableAttribute(True), DefaultValue(enumSearchableField.NotSearchable)> _
     ''' empty list clears the box. The builder grows past its initial 255 characters if needed.
     ''' </summary>
     Private Sub ShowOutToTextBox()
-        Dim intLop As Integer
+        Dim intLoop As Integer
         Dim objStrBuilder As New System.Text.StringBuilder(255)
 
         Try
             If m_strDialogFileNames.Count > 0 Then
-                For intLop = 0 To m_strDialogFileNames.Count - 1
-                    If intLop > 0 Then
+                For intLoop = 0 To m_strDialogFileNames.Count - 1
+                    If intLoop > 0 Then
                         objStrBuilder.Append(";")
                     End If
-                    objStrBuilder.Append(m_strDialogFileNames(intLop))
+                    objStrBuilder.Append(m_strDialogFileNames(intLoop))
                 Next
 
                 txtEdit.Text = objStrBuilder.ToString()
@@ -798,7 +798,7 @@ BrowsableAttribute(True), DefaultValue(enumSearchableField.NotSearchable)> _
     End Sub
 
     Private Sub PerformFileDialogSection()
-        Dim intLop As Integer
+        Dim intLoop As Integer
 
         Try
             ' A cancelled dialog leaves the box as it was. Otherwise the list is rebuilt by
@@ -809,11 +809,11 @@ BrowsableAttribute(True), DefaultValue(enumSearchableField.NotSearchable)> _
             'Get file name
             If OpenFileDialog.Multiselect = True Then
                 If OpenFileDialog.FileNames.Length > 0 Then
-                    For intLop = 0 To OpenFileDialog.FileNames.Length - 1
+                    For intLoop = 0 To OpenFileDialog.FileNames.Length - 1
                         ' Names already in the list are skipped, so each file appears once, in
                         ' order of first appearance.
-                        If m_strDialogFileNames.Contains(OpenFileDialog.FileNames(intLop)) = False Then
-                            m_strDialogFileNames.Add(OpenFileDialog.FileNames(intLop))
+                        If m_strDialogFileNames.Contains(OpenFileDialog.FileNames(intLoop)) = False Then
+                            m_strDialogFileNames.Add(OpenFileDialog.FileNames(intLoop))
                         End If
                     Next
                 End If

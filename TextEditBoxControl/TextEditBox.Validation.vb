@@ -560,16 +560,16 @@ Partial Public Class TextEditBox
         '' valid flag for function return
         Dim blnPerformStringTypeFormatOutput As Boolean = True
         '' to store pattern
-        Dim cmmPattern As StringPattern
+        Dim objPattern As StringPattern
 
         Try
             '' if pattern is set, format input data
             '' into standard pattern
             If m_strOutputFormatPattern.Equals(String.Empty) = False Then
 
-                cmmPattern = New StringPattern
+                objPattern = New StringPattern
 
-                With cmmPattern
+                With objPattern
                     txtEdit.Text = _
                             .FillStringPattern(txtEdit.Text, _
                                         m_strOutputFormatPattern, _
@@ -631,8 +631,8 @@ Partial Public Class TextEditBox
             End Try
         Finally
             Try
-                If cmmPattern IsNot Nothing Then
-                    cmmPattern = Nothing
+                If objPattern IsNot Nothing Then
+                    objPattern = Nothing
                 End If
             Catch
                 '' Do nothing
