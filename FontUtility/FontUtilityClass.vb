@@ -25,7 +25,7 @@ Public Class FontUtilityClass
 
 			cFont = New Drawing.Font(CheckFontFamily(strFont), intFontSize)
 
-		Catch FontNotFound As Exception
+		Catch ex As Exception
 
 		End Try
 
@@ -41,7 +41,7 @@ Public Class FontUtilityClass
 
 			cFont = New Drawing.Font(CheckFontFamily(strFont), intFontSize, FontStyle)
 
-		Catch FontNotFound As Exception
+		Catch ex As Exception
 
 		End Try
 
